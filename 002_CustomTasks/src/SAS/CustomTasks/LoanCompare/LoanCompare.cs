@@ -4,10 +4,8 @@ using System.Text;
 
 using SAS;
 using SAS.Shared.AddIns;
-using SAS.SharedUI;
 using Microsoft.Win32;
 using System.Reflection;
-using SAS.Interop.SAS;
 using sd = System.Diagnostics;
 
 namespace SAS.CustomTasks.LoanCompare

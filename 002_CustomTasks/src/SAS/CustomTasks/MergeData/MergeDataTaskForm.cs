@@ -6,7 +6,6 @@ using System.Windows.Forms;
 using System.IO;
 
 using SAS;
-using SAS.Shared;
 using SAS.Shared.AddIns;
 using SAS.CustomTasks;
 using SAS.CustomTasks.MergeData;
