@@ -163,7 +163,13 @@ namespace HostStandIn
         public ISASTaskData[] ShowInputDataSelector(IWin32Window owner, DataSelectionMode selection, ServerAccessMode access,
             string server, string library, string suggestedName, ref string selectedName)
         {
-            throw new NotSupportedException("The stand-in has no data selector yet.");
+            using (DataSelector selector = new DataSelector(this, server, library))
+            {
+                if (selector.ShowDialog(owner) != DialogResult.OK || selector.Selected == null)
+                    return null;
+                selectedName = selector.Selected.File;
+                return new ISASTaskData[] { selector.Selected };
+            }
         }
 
         public void AddInputData(ISASTaskData data)

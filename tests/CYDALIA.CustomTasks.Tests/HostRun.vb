@@ -11,21 +11,28 @@ Public Module HostRun
         Return New Consumer(Consumer.DefaultDataRoot, active)
     End Function
 
-    ''' <summary>Runs the task as TaskHost does; drive gets the task's dialog. Returns what the host printed.</summary>
-    Public Function Run(ByVal task As ISASTaskAddIn, ByVal consumer As Consumer, ByVal stateFile As String, ByVal driveForm As Action(Of Form)) As String
+    ''' <summary>
+    ''' Runs the task as TaskHost does; driveForm gets the task's dialog and then, in turn, the windows
+    ''' opened from it. Returns what the host printed.
+    ''' </summary>
+    Public Function Run(ByVal task As ISASTaskAddIn, ByVal consumer As Consumer, ByVal stateFile As String, ByVal driveForm As Action(Of Form), ByVal ParamArray later() As Action(Of Form)) As String
         Dim output As New StringWriter()
         Dim stdout As TextWriter = Console.Out
         Console.SetOut(output)
         Try
-            Drive(Function() TaskHost.Program.Run(task, consumer, stateFile), driveForm)
+            Drive(Function() TaskHost.Program.Run(task, consumer, stateFile), driveForm, later)
         Finally
             Console.SetOut(stdout)
         End Try
         Return output.ToString().Replace(vbCrLf, vbLf)
     End Function
 
-    ''' <summary>Calls show; the first window it opens goes to drive, later ones are noted in Opened and closed.</summary>
-    Public Function Drive(Of T)(ByVal show As Func(Of T), ByVal driveForm As Action(Of Form)) As T
+    ''' <summary>
+    ''' Calls show; the first window it opens goes to driveForm, later ones to the actions of later in
+    ''' turn; when those run out, a window is noted in Opened and closed.
+    ''' </summary>
+    Public Function Drive(Of T)(ByVal show As Func(Of T), ByVal driveForm As Action(Of Form), ByVal ParamArray later() As Action(Of Form)) As T
+        Dim actions As New Queue(Of Action(Of Form))(later)
         Opened.Clear()
         Dim seen As New List(Of Form)
         Dim failure As Exception = Nothing
@@ -42,17 +49,23 @@ Public Module HostRun
                 End If
                 For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso Not seen.Contains(x)).ToList()
                     seen.Add(f)
-                    If seen.Count > 1 Then
+                    Dim action As Action(Of Form) = If(seen.Count = 1, driveForm, If(actions.Count > 0, actions.Dequeue(), Nothing))
+                    If action Is Nothing Then
                         Opened.Add(f.Text)
                         f.Close()
                         Continue For
                     End If
-                    Try
-                        driveForm(f)
-                    Catch e As Exception
-                        failure = e
-                        f.Close()
-                    End Try
+                    ' Run outside the tick, so that the timer goes on while the action opens another window.
+                    Dim form As Form = f
+                    form.BeginInvoke(CType(
+                        Sub()
+                            Try
+                                action(form)
+                            Catch e As Exception
+                                failure = e
+                                form.Close()
+                            End Try
+                        End Sub, MethodInvoker))
                 Next
             End Sub
         timer.Start()
@@ -72,4 +85,18 @@ Public Module HostRun
     Public Sub Press(ByVal form As Control, ByVal button As String)
         CType(Find(form, button), Button).PerformClick()
     End Sub
+
+    ''' <summary>Selects the item whose text is given in a list or combo box.</summary>
+    Public Sub Choose(ByVal form As Control, ByVal list As String, ByVal item As String)
+        Dim control As Object = Find(form, list)
+        Dim index As Integer = control.FindStringExact(item)
+        If index < 0 Then Throw New ArgumentException(item & " is not in " & list)
+        control.SelectedIndex = index
+    End Sub
+
+    ''' <summary>The texts of the items of a list or combo box.</summary>
+    Public Function Items(ByVal form As Control, ByVal list As String) As String()
+        Dim control As Object = Find(form, list)
+        Return CType(control.Items, IList).Cast(Of Object)().Select(Function(i) i.ToString()).ToArray()
+    End Function
 End Module

@@ -17,8 +17,11 @@ public static class HostRun
         return new Consumer(HostStandIn.Consumer.DefaultDataRoot, active);
     }
 
-    /// <summary>Runs the task as TaskHost does; drive gets the task's dialog. Returns what the host printed.</summary>
-    public static string Run(ISASTaskAddIn task, Consumer consumer, string stateFile, Action<Form> drive)
+    /// <summary>
+    /// Runs the task as TaskHost does; drive gets the task's dialog and then, in turn, the windows
+    /// opened from it. Returns what the host printed.
+    /// </summary>
+    public static string Run(ISASTaskAddIn task, Consumer consumer, string stateFile, Action<Form> drive, params Action<Form>[] then)
     {
         StringWriter output = new StringWriter();
         TextWriter stdout = Console.Out, stderr = Console.Error;
@@ -26,7 +29,7 @@ public static class HostRun
         Console.SetError(output);
         try
         {
-            Drive(() => TaskHost.Program.Run(task, consumer, stateFile), drive);
+            Drive(() => TaskHost.Program.Run(task, consumer, stateFile), drive, then);
         }
         finally
         {
@@ -36,9 +39,13 @@ public static class HostRun
         return output.ToString().Replace("\r\n", "\n");
     }
 
-    /// <summary>Calls show; the first window it opens goes to drive, later ones are noted in Opened and closed.</summary>
-    public static T Drive<T>(Func<T> show, Action<Form> drive)
+    /// <summary>
+    /// Calls show; the first window it opens goes to drive, later ones to the actions of then in
+    /// turn; when those run out, a window is noted in Opened and closed.
+    /// </summary>
+    public static T Drive<T>(Func<T> show, Action<Form> drive, params Action<Form>[] then)
     {
+        Queue<Action<Form>> actions = new Queue<Action<Form>>(then);
         Opened.Clear();
         List<Form> seen = new List<Form>();
         Exception failure = null;
@@ -54,21 +61,27 @@ public static class HostRun
             foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.Visible && !seen.Contains(f)).ToList())
             {
                 seen.Add(f);
-                if (seen.Count > 1)
+                Action<Form> action = seen.Count == 1 ? drive : actions.Count > 0 ? actions.Dequeue() : null;
+                if (action == null)
                 {
                     Opened.Add(f.Text);
                     f.Close();
                     continue;
                 }
-                try
+                // Run outside the tick, so that the timer goes on while the action opens another window.
+                Form form = f;
+                form.BeginInvoke((MethodInvoker)delegate
                 {
-                    drive(f);
-                }
-                catch (Exception e)
-                {
-                    failure = e;
-                    f.Close();
-                }
+                    try
+                    {
+                        action(form);
+                    }
+                    catch (Exception e)
+                    {
+                        failure = e;
+                        form.Close();
+                    }
+                });
             }
         };
         timer.Start();
@@ -93,5 +106,23 @@ public static class HostRun
     public static void Press(this Control form, string button)
     {
         form.Find<Button>(button).PerformClick();
+    }
+
+    /// <summary>Selects the item whose text is given in a list or combo box.</summary>
+    public static void Choose(this Control form, string list, string item)
+    {
+        ListControl control = form.Find<ListControl>(list);
+        int index = control is ComboBox ? ((ComboBox)control).FindStringExact(item) : ((ListBox)control).FindStringExact(item);
+        if (index < 0)
+            throw new ArgumentException(item + " is not in " + list);
+        control.SelectedIndex = index;
+    }
+
+    /// <summary>The texts of the items of a list or combo box.</summary>
+    public static string[] Items(this Control form, string list)
+    {
+        Control control = form.Find<Control>(list);
+        IEnumerable<object> items = control is ComboBox ? ((ComboBox)control).Items.Cast<object>() : ((ListBox)control).Items.Cast<object>();
+        return items.Select(i => i.ToString()).ToArray();
     }
 }

@@ -48,6 +48,7 @@ Partial Class MergeDataHelpForm2
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.MinimumSize = New System.Drawing.Size(300, 300)
+        Me.KeyPreview = True
         Me.Name = "MergeDataHelpForm2"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent

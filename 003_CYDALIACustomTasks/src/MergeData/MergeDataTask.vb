@@ -618,7 +618,7 @@ Public Class MergeDataTask
             sb.Append(vbTab & "INMASTER=0;" & vbCrLf)
             sb.Append(vbTab & "MERGE")
             sb.Append(String.Format(" WORK.SORTSortedDS1(IN=INMASTER)"))
-            For i As Integer = 0 To numDataSets - 1
+            For i As Integer = 1 To numDataSets - 1
                 sb.Append(String.Format(" WORK.SORTSortedDS{0}", i + 1))
             Next
             sb.Append("; " & vbCrLf)

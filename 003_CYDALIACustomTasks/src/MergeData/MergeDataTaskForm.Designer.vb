@@ -298,6 +298,7 @@ Partial Class MergeDataTaskForm
         Me.MaximizeBox = False
         Me.MinimizeBox = False
         Me.MinimumSize = New System.Drawing.Size(500, 552)
+        Me.KeyPreview = True
         Me.Name = "MergeDataTaskForm"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
