@@ -463,6 +463,9 @@ namespace EGAddin.LifeExpectancy
                     gender = ((s == "Male") ? LEGender.Male : LEGender.Female);
                     datacards = txt.ReadElementString("cacheddata");
                     datacards = datacards.Replace("_nl_", @"\r\n");
+                    // The restored cards belong to the restored age and gender, so they are reused.
+                    agelasttime = age;
+                    genderlasttime = gender;
                     bShowReport = XmlConvert.ToBoolean(txt.ReadElementString("report"));
                     txt.ReadEndElement();
                 txt.Close();
