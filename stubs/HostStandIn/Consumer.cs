@@ -92,6 +92,7 @@ namespace HostStandIn
     public class Consumer : ISASTaskConsumer2, ISASTaskSubmit
     {
         private readonly List<ISASTaskData> inputs = new List<ISASTaskData>();
+        private readonly Dictionary<string, SAS.Workspace> workspaces = new Dictionary<string, SAS.Workspace>();
 
         /// <summary>The programs handed to Submit, in order, for the host to print.</summary>
         public readonly List<string> Submitted = new List<string>();
@@ -155,9 +156,16 @@ namespace HostStandIn
                 : new string[0];
         }
 
+        /// <summary>The server's workspace, one per server; null for a server the host does not have.</summary>
         public object Workspace(string server)
         {
-            throw new NotSupportedException("The stand-in has no workspaces yet.");
+            string[] servers;
+            Servers(out servers);
+            if (!servers.Contains(server))
+                return null;
+            if (!workspaces.ContainsKey(server))
+                workspaces[server] = new SAS.Workspace(this, server);
+            return workspaces[server];
         }
 
         public ISASTaskData[] ShowInputDataSelector(IWin32Window owner, DataSelectionMode selection, ServerAccessMode access,
