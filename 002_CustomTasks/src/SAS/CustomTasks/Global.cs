@@ -1,3 +1,4 @@
+using System.Drawing;
 using System.IO;
 using System.Reflection;
 
@@ -15,6 +16,17 @@ namespace SAS.CustomTasks
 		{
 			using (StreamReader reader = new StreamReader(Assembly.GetExecutingAssembly().GetManifestResourceStream(name)))
 				return reader.ReadToEnd();
+		}
+
+		/// <summary>
+		/// Returns an icon embedded in this assembly as an image of the given size; the name is given
+		/// without the assembly's namespace, for example AreaBar.Type_Num.ico.
+		/// </summary>
+		public static Image GetImageFromResources(string name, Size size)
+		{
+			using (Stream stream = Assembly.GetExecutingAssembly().GetManifestResourceStream("SAS.CustomTasks." + name))
+			using (Icon icon = new Icon(stream, size))
+				return icon.ToBitmap();
 		}
 	}
 }

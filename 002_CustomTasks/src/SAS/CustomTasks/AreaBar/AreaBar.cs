@@ -19,10 +19,10 @@ namespace SAS.CustomTasks.AreaBar
 		private string  category = string.Empty;
 		private string  response = string.Empty;
 		private string  width = string.Empty;
-		private string  wstat = string.Empty;
+		private string  wstat = "SUM";
 		private bool	bShowSubgroup = false;
 		private string  subgroup = string.Empty;
-		private string  rstat = string.Empty;
+		private string  rstat = "SUM";
 		
 		public AreaBar()
 		{

@@ -1,0 +1,67 @@
+using System.IO;
+using System.Windows.Forms;
+using SAS.CustomTasks.AreaBar;
+using Xunit;
+
+public class AreaBarTests
+{
+    [Fact]
+    public void TheChosenTableAndRolesGiveProcGareabarAndComeBackFromTheState()
+    {
+        string state = Path.GetTempFileName();
+        File.Delete(state);
+        bool sumPreselected = false;
+        string output = HostRun.Run(new AreaBar(), HostRun.Consumer("Local:SASHELP.SALES"), state, form =>
+        {
+            sumPreselected = form.Find<RadioButton>("rbSumWidth").Checked && form.Find<RadioButton>("rbSumSubgroup").Checked;
+            form.Choose("cmbCategoryVar", "Region");
+            form.Choose("cmbResponseVar", "Revenue");
+            form.Choose("cmbWidthVar", "Units");
+            form.Find<RadioButton>("rbPercentageWidth").Checked = true;
+            // As a click does: under Mono only a change of CheckState raises CheckStateChanged.
+            form.Find<CheckBox>("checkBox1").CheckState = CheckState.Checked;
+            form.Choose("cmbSubgroupVar", "Product");
+            form.Press("btnOK");
+        });
+
+        Assert.True(sumPreselected);
+        Assert.Contains("proc gareabar data=SASHELP.SALES;\n\tvbar Region*Units / sumvar=Revenue cframe=white wstat=PERCENT rstat=SUM discrete " +
+            "subgroup=Product des=\"\" name=\"&name\";\nrun;\n", output);
+
+        string[] restored = null;
+        HostRun.Run(new AreaBar(), HostRun.Consumer("Local:SASHELP.CLASS"), state, form =>
+        {
+            restored = new[] { form.Find<ComboBox>("cmbLibs").Text, form.Find<ComboBox>("cmbDatasets").Text, form.Find<ComboBox>("cmbCategoryVar").Text,
+                form.Find<ComboBox>("cmbWidthVar").Text, form.Find<ComboBox>("cmbSubgroupVar").Text, form.Find<RadioButton>("rbPercentageWidth").Checked.ToString() };
+            form.Press("btnCancel");
+        });
+        Assert.Equal(new[] { "SASHELP", "SALES", "Region", "Units", "Product", "True" }, restored);
+    }
+
+    [Fact]
+    public void TheRoleListsComeFromTheTablesColumnsAndARoleMayNotRepeatAnother()
+    {
+        string[] categories = null, responses = null;
+        string firstMissing = null, duplicate = null;
+        bool okWithDuplicate = true;
+        HostRun.Run(new AreaBar(), HostRun.Consumer("Local:SASHELP.SALES"), null, form =>
+        {
+            categories = form.Items("cmbCategoryVar");
+            responses = form.Items("cmbResponseVar");
+            firstMissing = form.Find<StatusBar>("statusBar1").Text;
+            form.Choose("cmbCategoryVar", "Cost");
+            form.Choose("cmbResponseVar", "Revenue");
+            form.Choose("cmbWidthVar", "Cost");
+            duplicate = form.Find<StatusBar>("statusBar1").Text;
+            okWithDuplicate = form.Find<Button>("btnOK").Enabled;
+            form.Press("btnCancel");
+        });
+
+        Assert.Equal(new[] { "Region", "Product", "Units", "Revenue", "Cost" }, categories);
+        Assert.Equal(new[] { "Units", "Revenue", "Cost" }, responses);
+        Assert.Equal("The Category role is not assigned.", firstMissing);
+        Assert.Equal("There are duplicate roles assigned.", duplicate);
+        Assert.False(okWithDuplicate);
+        Assert.Equal(new[] { "Duplication Error" }, HostRun.Opened);
+    }
+}
