@@ -193,6 +193,9 @@ namespace HostStandIn
         public void SubmitCode(string code, string server, bool wait)
         {
             Submitted.Add(code);
+            SAS.Workspace workspace = Workspace(server) as SAS.Workspace;
+            if (workspace != null)
+                workspace.Submit(code);
         }
     }
 }

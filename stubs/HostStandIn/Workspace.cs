@@ -1,6 +1,7 @@
 // Stand-in for a SAS server's workspace (namespace SAS): it does not run SAS programs, but answers
 // the SQL queries the tasks send (dictionary tables and whole tables) from the stand-in server's
-// data folder. The OleDb and ADODB stand-ins find it by its UniqueIdentifier.
+// data folder, and formats values plainly with the picture formats submitted to it. The OleDb and
+// ADODB stand-ins find it by its UniqueIdentifier.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -14,6 +15,41 @@ namespace SAS
     public interface IWorkspace
     {
         string UniqueIdentifier { get; }
+        Utilities Utilities { get; }
+    }
+
+    public class Utilities
+    {
+        public FormatService FormatService { get; internal set; }
+    }
+
+    /// <summary>Formats values plainly (the invariant text of each value) with formats the server knows.</summary>
+    public class FormatService
+    {
+        internal readonly HashSet<string> Formats = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+
+        /// <summary>A handle for each known format name; an error for each name never submitted.</summary>
+        public void Load(Array formatTypes, Array formatNames, out Array handles, out Array errors)
+        {
+            string[] names = formatNames.Cast<string>().ToArray();
+            handles = Enumerable.Range(0, names.Length).ToArray();
+            errors = names.Where(n => !Formats.Contains(n)).Select(n => "ERROR: The format " + n + " was not found or could not be loaded.").ToArray();
+        }
+
+        public void FormatNumericValues(Array handles, Array lengths, Array decimals, Array values, Array missing, out Array formatted,
+            out Array errors, out Array errorIndices, out Array errorCodes, out Array errorMessages)
+        {
+            string[,] text = new string[values.GetLength(0), values.GetLength(1)];
+            for (int i = 0; i < values.GetLength(0); i++)
+                for (int j = 0; j < values.GetLength(1); j++)
+                    text[i, j] = Convert.ToDouble(values.GetValue(i, j)).ToString(CultureInfo.InvariantCulture);
+            formatted = text;
+            errors = errorIndices = errorCodes = errorMessages = new int[0];
+        }
+
+        public void Unload(Array handles)
+        {
+        }
     }
 
     public class Workspace : IWorkspace
@@ -27,11 +63,22 @@ namespace SAS
             this.consumer = consumer;
             this.server = server;
             UniqueIdentifier = Guid.NewGuid().ToString();
+            Utilities = new Utilities { FormatService = new FormatService() };
             lock (all)
                 all[UniqueIdentifier] = this;
         }
 
         public string UniqueIdentifier { get; private set; }
+        public Utilities Utilities { get; private set; }
+
+        /// <summary>Notes the picture formats that a submitted PROC FORMAT creates or PROC CATALOG deletes.</summary>
+        public void Submit(string code)
+        {
+            foreach (Match m in Regex.Matches(code, @"\bPICTURE\s+(\w+)", RegexOptions.IgnoreCase))
+                Utilities.FormatService.Formats.Add(m.Groups[1].Value);
+            foreach (Match m in Regex.Matches(code, @"\bDELETE\s+(\w+)\s*/\s*ENTRYTYPE\s*=\s*FORMAT", RegexOptions.IgnoreCase))
+                Utilities.FormatService.Formats.Remove(m.Groups[1].Value);
+        }
 
         /// <summary>The workspace named by "SAS Workspace ID=&lt;id&gt;" in a connection string.</summary>
         public static Workspace FromConnectionString(string connection)

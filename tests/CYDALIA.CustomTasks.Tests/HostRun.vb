@@ -44,7 +44,7 @@ Public Module HostRun
                 If ticks > 600 Then
                     If failure Is Nothing Then failure = New TimeoutException("The dialog was not closed.")
                     For Each f As Form In seen
-                        f.Close()
+                        f.DialogResult = DialogResult.Cancel
                     Next
                 End If
                 For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible AndAlso Not seen.Contains(x)).ToList()
@@ -63,7 +63,7 @@ Public Module HostRun
                                 action(form)
                             Catch e As Exception
                                 failure = e
-                                form.Close()
+                                form.DialogResult = DialogResult.Cancel
                             End Try
                         End Sub, MethodInvoker))
                 Next

@@ -56,7 +56,7 @@ public static class HostRun
             if (++ticks > 600)
             {
                 failure = failure ?? new TimeoutException("The dialog was not closed.");
-                foreach (Form f in seen) f.Close();
+                foreach (Form f in seen) f.DialogResult = DialogResult.Cancel;
             }
             foreach (Form f in Application.OpenForms.Cast<Form>().Where(f => f.Visible && !seen.Contains(f)).ToList())
             {
@@ -79,7 +79,7 @@ public static class HostRun
                     catch (Exception e)
                     {
                         failure = e;
-                        form.Close();
+                        form.DialogResult = DialogResult.Cancel;
                     }
                 });
             }

@@ -594,6 +594,8 @@ Public Class DefinitionPanel
 
         btnRemoveAllMasks.Enabled = (lvwRanges.Items.Count > 1)
         btnTest.Enabled = IsAbleToBeRun
+        ' Every change to the ranges ends here, so the wizard's Finish button and preview follow it.
+        RaiseEvent ParametersUpdated(Me, EventArgs.Empty)
 
     End Sub
 

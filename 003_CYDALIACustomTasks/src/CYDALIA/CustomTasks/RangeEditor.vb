@@ -611,6 +611,7 @@ Public Class RangeEditor
     End Sub
     Private Sub chkUseMultiplier_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkUseMultiplier.CheckedChanged
         _OutputRangeItem.UseMultiplier = chkUseMultiplier.Checked
+        txtMultiplier.Enabled = ((_PictureType = 0) And chkUseMultiplier.Checked)
     End Sub
     Private Sub txtMultiplier_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtMultiplier.Validating
         Dim tmpDouble As Double
@@ -737,9 +738,9 @@ Public Class RangeEditor
             optUseStartValue.Select()
         End If
         txtStartValue.Text = _OutputRangeItem.StartValue.ToString
-        ' Both pickers are loaded through the datetime conversion whatever the picture type. The
-        ' time picker shows the time part of the same DateTime.
-        dateStartValue.Value = UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.StartValue)
+        ' A date picture's value counts days; the others count seconds, which the datetime
+        ' conversion takes. The time picker shows the time part of the same DateTime.
+        dateStartValue.Value = If(_PictureType = 1, UtilityMethods.SASDateToDotNetDateTime(CInt(_OutputRangeItem.StartValue)), UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.StartValue))
         timeStartValue.Value = dateStartValue.Value
         chkIncludeStartValue.Checked = _OutputRangeItem.IncludeStartValue
 
@@ -749,7 +750,7 @@ Public Class RangeEditor
             optUseEndValue.Select()
         End If
         txtEndValue.Text = _OutputRangeItem.EndValue.ToString
-        dateEndValue.Value = UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.EndValue)
+        dateEndValue.Value = If(_PictureType = 1, UtilityMethods.SASDateToDotNetDateTime(CInt(_OutputRangeItem.EndValue)), UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.EndValue))
         timeEndValue.Value = dateEndValue.Value
         chkIncludeEndValue.Checked = _OutputRangeItem.IncludeEndValue
 
