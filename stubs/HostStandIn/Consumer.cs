@@ -76,16 +76,21 @@ namespace HostStandIn
 
         public ISASTaskDataColumn ColumnInfoByIndex(int index)
         {
-            Table t = Read();
-            bool numeric = t.Numeric[index];
-            int length = numeric ? 8 : Math.Max(1, t.Rows.Select(r => index < r.Length ? r[index].Length : 0).DefaultIfEmpty(1).Max());
-            return new Column { Name = t.Names[index], Length = length, Group = numeric ? VariableGroup.Numeric : VariableGroup.Character };
+            return ColumnInfo(Read(), index);
         }
 
         public ISASTaskDataColumn ColumnInfoByName(string name)
         {
-            int index = Array.FindIndex(Read().Names, n => string.Equals(n, name, StringComparison.OrdinalIgnoreCase));
-            return index < 0 ? null : ColumnInfoByIndex(index);
+            Table t = Read();
+            int index = Array.FindIndex(t.Names, n => string.Equals(n, name, StringComparison.OrdinalIgnoreCase));
+            return index < 0 ? null : ColumnInfo(t, index);
+        }
+
+        private static ISASTaskDataColumn ColumnInfo(Table t, int index)
+        {
+            bool numeric = t.Numeric[index];
+            int length = numeric ? 8 : Math.Max(1, t.Rows.Select(r => index < r.Length ? r[index].Length : 0).DefaultIfEmpty(1).Max());
+            return new Column { Name = t.Names[index], Length = length, Group = numeric ? VariableGroup.Numeric : VariableGroup.Character };
         }
     }
 
@@ -173,10 +178,11 @@ namespace HostStandIn
         {
             using (DataSelector selector = new DataSelector(this, server, library))
             {
-                if (selector.ShowDialog(owner) != DialogResult.OK || selector.Selected == null)
+                TaskData selected = selector.ShowDialog(owner) == DialogResult.OK ? selector.Selected : null;
+                if (selected == null)
                     return null;
-                selectedName = selector.Selected.File;
-                return new ISASTaskData[] { selector.Selected };
+                selectedName = selected.File;
+                return new ISASTaskData[] { selected };
             }
         }
 
