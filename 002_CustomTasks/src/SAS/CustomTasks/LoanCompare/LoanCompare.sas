@@ -4,12 +4,12 @@ data work.pfjgraph;
     set work.pfj;
     length Part $10;
     Part = 'Principal'; Paid = amount; output;
-    Part = 'Interest';  Paid = totint; output;
+    Part = 'Interest';  Paid = interest; output;
 run;
 
 title 'Loan pay-off';
 proc gchart data=work.pfjgraph;
-    hbar _label_ / sumvar=Paid subgroup=Part sum;
+    hbar label / sumvar=Paid subgroup=Part sum;
 run;
 quit;
 title;
