@@ -56,4 +56,21 @@ Public Class MergeDataTests
         Assert.Equal({"ID"}, afterThree)
         Assert.Equal({"ID"}, afterRemove)
     End Sub
+
+    <Fact>
+    Public Sub ChoosingACommonVariableMergeWithNoCommonVariableDisablesOK()
+        Dim okByOrder As Boolean = False, okByVariable As Boolean = True
+        Run(New MergeDataTask(), NewConsumer("Local:MYLIB.CUSTOMERS"), Nothing,
+            Sub(form)
+                CType(Find(form, "DatasetOrderMergeRadioButton"), RadioButton).Checked = True
+                Press(form, "AddDataButton")
+                okByOrder = Find(form, "btnOK").Enabled
+                CType(Find(form, "CommonVariableMergeRadioButton"), RadioButton).Checked = True
+                okByVariable = Find(form, "btnOK").Enabled
+                Press(form, "btnCancel")
+            End Sub, SelectTable("SASHELP", "SALES"))
+
+        Assert.True(okByOrder)
+        Assert.False(okByVariable)
+    End Sub
 End Class

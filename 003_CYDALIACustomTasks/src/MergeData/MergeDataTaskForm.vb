@@ -482,6 +482,7 @@ Public Class MergeDataTaskForm
 			CommonMergeVariableComboBox.Visible = False
 			CommonMergeVariableLabel.Visible = False
 		End If
+		SASCodeValidity()
 
 	End Sub
 
