@@ -18,8 +18,7 @@ public class AreaBarTests
             form.Choose("cmbResponseVar", "Revenue");
             form.Choose("cmbWidthVar", "Units");
             form.Find<RadioButton>("rbPercentageWidth").Checked = true;
-            // As a click does: under Mono only a change of CheckState raises CheckStateChanged.
-            form.Find<CheckBox>("checkBox1").CheckState = CheckState.Checked;
+            form.Find<CheckBox>("checkBox1").Checked = true;
             form.Choose("cmbSubgroupVar", "Product");
             form.Press("btnOK");
         });
@@ -32,10 +31,11 @@ public class AreaBarTests
         HostRun.Run(new AreaBar(), HostRun.Consumer("Local:SASHELP.CLASS"), state, form =>
         {
             restored = new[] { form.Find<ComboBox>("cmbLibs").Text, form.Find<ComboBox>("cmbDatasets").Text, form.Find<ComboBox>("cmbCategoryVar").Text,
-                form.Find<ComboBox>("cmbWidthVar").Text, form.Find<ComboBox>("cmbSubgroupVar").Text, form.Find<RadioButton>("rbPercentageWidth").Checked.ToString() };
+                form.Find<ComboBox>("cmbWidthVar").Text, form.Find<ComboBox>("cmbSubgroupVar").Text, form.Find<RadioButton>("rbPercentageWidth").Checked.ToString(),
+                form.Find<ComboBox>("cmbSubgroupVar").Enabled.ToString() };
             form.Press("btnCancel");
         });
-        Assert.Equal(new[] { "SASHELP", "SALES", "Region", "Units", "Product", "True" }, restored);
+        Assert.Equal(new[] { "SASHELP", "SALES", "Region", "Units", "Product", "True", "True" }, restored);
     }
 
     [Fact]
@@ -63,5 +63,23 @@ public class AreaBarTests
         Assert.Equal("There are duplicate roles assigned.", duplicate);
         Assert.False(okWithDuplicate);
         Assert.Equal(new[] { "Duplication Error" }, HostRun.Opened);
+    }
+
+    [Fact]
+    public void ChoosingAnotherTableDropsTheSubgroup()
+    {
+        string output = HostRun.Run(new AreaBar(), HostRun.Consumer("Local:SASHELP.SALES"), null, form =>
+        {
+            form.Find<CheckBox>("checkBox1").CheckState = CheckState.Checked; // as a click does
+            form.Choose("cmbSubgroupVar", "Product");
+            form.Choose("cmbDatasets", "CLASS");
+            form.Choose("cmbCategoryVar", "Name");
+            form.Choose("cmbResponseVar", "Height");
+            form.Choose("cmbWidthVar", "Age");
+            form.Press("btnOK");
+        });
+
+        Assert.Contains("vbar Name*Age / sumvar=Height ", output);
+        Assert.DoesNotContain("subgroup=", output);
     }
 }

@@ -296,7 +296,7 @@ namespace SAS.CustomTasks.AreaBar
 			this.checkBox1.Size = new System.Drawing.Size(128, 24);
 			this.checkBox1.TabIndex = 14;
 			this.checkBox1.Text = "Speci&fy Subgroup";
-			this.checkBox1.CheckStateChanged += new System.EventHandler(this.checkBox1_CheckStateChanged);
+			this.checkBox1.CheckedChanged += new System.EventHandler(this.checkBox1_CheckStateChanged);
 			// 
 			// label8
 			// 
@@ -995,7 +995,7 @@ namespace SAS.CustomTasks.AreaBar
 
 		/// <summary>
 		/// Clears every role list and value. It also unchecks the subgroup box, which raises
-		/// CheckStateChanged and disables the subgroup controls.
+		/// CheckedChanged and disables the subgroup controls.
 		/// </summary>
 		private void InitializeUI()
 		{
