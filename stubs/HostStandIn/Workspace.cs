@@ -1,6 +1,6 @@
 // Stand-in for a SAS server's workspace (namespace SAS): it does not run SAS programs, but answers
 // the SQL queries the tasks send (dictionary tables and whole tables) from the stand-in server's
-// data folder, and formats values plainly with the picture formats submitted to it. The OleDb and
+// data folder, and formats values with the picture formats submitted to it. The OleDb and
 // ADODB stand-ins find it by its UniqueIdentifier.
 using System;
 using System.Collections.Generic;
@@ -23,32 +23,43 @@ namespace SAS
         public FormatService FormatService { get; internal set; }
     }
 
-    /// <summary>Formats values plainly (the invariant text of each value) with formats the server knows.</summary>
+    /// <summary>Formats values with the picture formats submitted to the server.</summary>
     public class FormatService
     {
-        internal readonly HashSet<string> Formats = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
+        internal readonly Dictionary<string, PictureFormat> Formats = new Dictionary<string, PictureFormat>(StringComparer.OrdinalIgnoreCase);
+        private readonly Dictionary<int, PictureFormat> loaded = new Dictionary<int, PictureFormat>();
+        private int nextHandle;
 
         /// <summary>A handle for each known format name; an error for each name never submitted.</summary>
         public void Load(Array formatTypes, Array formatNames, out Array handles, out Array errors)
         {
             string[] names = formatNames.Cast<string>().ToArray();
-            handles = Enumerable.Range(0, names.Length).ToArray();
-            errors = names.Where(n => !Formats.Contains(n)).Select(n => "ERROR: The format " + n + " was not found or could not be loaded.").ToArray();
+            handles = names.Select(n =>
+            {
+                PictureFormat format;
+                Formats.TryGetValue(n, out format);
+                loaded[nextHandle] = format;
+                return nextHandle++;
+            }).ToArray();
+            errors = names.Where(n => !Formats.ContainsKey(n)).Select(n => "ERROR: The format " + n + " was not found or could not be loaded.").ToArray();
         }
 
+        /// <summary>values[i, j] written with the format of handles[i]; missing[i, j] nonzero marks a missing value.</summary>
         public void FormatNumericValues(Array handles, Array lengths, Array decimals, Array values, Array missing, out Array formatted,
             out Array errors, out Array errorIndices, out Array errorCodes, out Array errorMessages)
         {
             string[,] text = new string[values.GetLength(0), values.GetLength(1)];
             for (int i = 0; i < values.GetLength(0); i++)
                 for (int j = 0; j < values.GetLength(1); j++)
-                    text[i, j] = Convert.ToDouble(values.GetValue(i, j)).ToString(CultureInfo.InvariantCulture);
+                    text[i, j] = loaded[(int)handles.GetValue(i)].Format(Convert.ToDouble(values.GetValue(i, j)), Convert.ToInt32(missing.GetValue(i, j)) != 0);
             formatted = text;
             errors = errorIndices = errorCodes = errorMessages = new int[0];
         }
 
         public void Unload(Array handles)
         {
+            foreach (int handle in handles)
+                loaded.Remove(handle);
         }
     }
 
@@ -71,11 +82,11 @@ namespace SAS
         public string UniqueIdentifier { get; private set; }
         public Utilities Utilities { get; private set; }
 
-        /// <summary>Notes the picture formats that a submitted PROC FORMAT creates or PROC CATALOG deletes.</summary>
+        /// <summary>Keeps the picture formats that a submitted PROC FORMAT creates; forgets those PROC CATALOG deletes.</summary>
         public void Submit(string code)
         {
-            foreach (Match m in Regex.Matches(code, @"\bPICTURE\s+(\w+)", RegexOptions.IgnoreCase))
-                Utilities.FormatService.Formats.Add(m.Groups[1].Value);
+            foreach (KeyValuePair<string, PictureFormat> format in PictureFormat.Parse(code))
+                Utilities.FormatService.Formats[format.Key] = format.Value;
             foreach (Match m in Regex.Matches(code, @"\bDELETE\s+(\w+)\s*/\s*ENTRYTYPE\s*=\s*FORMAT", RegexOptions.IgnoreCase))
                 Utilities.FormatService.Formats.Remove(m.Groups[1].Value);
         }

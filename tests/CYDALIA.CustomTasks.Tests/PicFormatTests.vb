@@ -10,6 +10,23 @@ Public Class PicFormatTests
         Return item
     End Function
 
+    Private Shared ReadOnly RangeFields As String() = {"Low", "StartValue", "IncludeStartValue", "High", "EndValue", "IncludeEndValue", "Mask", "NoEdit",
+                                                       "UsePrefix", "Prefix", "UseFillChar", "FillChar", "UseMultiplier", "Multiplier"}
+
+    ''' <summary>The saved state of a picture on the wizard's second page, as the host hands it back.</summary>
+    Private Shared Function State(ByVal pictureType As PictureTypes, ByVal testValues As Double(), ByVal ParamArray ranges() As RangeItem) As String
+        Return (<PicFormat><CurrentPage>2</CurrentPage><FormatName>F</FormatName><PictureType><%= CInt(pictureType) %></PictureType>
+                    <ServerName>Local</ServerName><LibraryName>WORK</LibraryName><UseDefaultWidth>false</UseDefaultWidth><DefaultWidth>12</DefaultWidth>
+                    <UseMinimumWidth>false</UseMinimumWidth><MinimumWidth>1</MinimumWidth><UseMaximumWidth>false</UseMaximumWidth><MaximumWidth>40</MaximumWidth>
+                    <RangeItems><RangeItemCount><%= ranges.Length %></RangeItemCount>
+                        <%= ranges.Select(Function(r, i) <<%= "RangeItem" & i %>><%= RangeFields.Select(Function(f) New XElement(f, GetType(RangeItem).GetField(f).GetValue(r))) %></>) %>
+                    </RangeItems>
+                    <UseMissingLabel>false</UseMissingLabel><MissingLabel></MissingLabel><UseOTHERLabel>false</UseOTHERLabel><OTHERLabel></OTHERLabel>
+                    <TestValueItems><TestValueItemCount><%= testValues.Length %></TestValueItemCount>
+                        <%= testValues.Select(Function(v, i) <<%= "TestValueItem" & i %>><%= v %></>) %>
+                    </TestValueItems></PicFormat>).ToString()
+    End Function
+
     <Fact>
     Public Sub NumericAndDatePicturesBecomeProcFormatCode()
         Dim general As New GeneralParameters With {.FormatName = "PCT", .PictureType = PictureTypes.Numeric, .LibraryName = "MYLIB",
@@ -108,14 +125,7 @@ Public Class PicFormatTests
     <Fact>
     Public Sub AnExistingDateRangeOpensOnItsOwnDates()
         Dim task As New PicFormat()
-        task.XmlState = "<PicFormat><CurrentPage>2</CurrentPage><FormatName>ISO</FormatName><PictureType>1</PictureType><ServerName>Local</ServerName>" &
-            "<LibraryName>WORK</LibraryName><UseDefaultWidth>false</UseDefaultWidth><DefaultWidth>12</DefaultWidth><UseMinimumWidth>false</UseMinimumWidth>" &
-            "<MinimumWidth>1</MinimumWidth><UseMaximumWidth>false</UseMaximumWidth><MaximumWidth>40</MaximumWidth><RangeItems><RangeItemCount>1</RangeItemCount>" &
-            "<RangeItem0><Low>false</Low><StartValue>21915</StartValue><IncludeStartValue>true</IncludeStartValue><High>false</High><EndValue>22280</EndValue>" &
-            "<IncludeEndValue>true</IncludeEndValue><Mask>%Y</Mask><NoEdit>false</NoEdit><UsePrefix>false</UsePrefix><Prefix></Prefix><UseFillChar>false</UseFillChar>" &
-            "<FillChar> </FillChar><UseMultiplier>false</UseMultiplier><Multiplier>1</Multiplier></RangeItem0></RangeItems><UseMissingLabel>false</UseMissingLabel>" &
-            "<MissingLabel></MissingLabel><UseOTHERLabel>false</UseOTHERLabel><OTHERLabel></OTHERLabel><TestValueItems><TestValueItemCount>0</TestValueItemCount>" &
-            "</TestValueItems></PicFormat>"
+        task.XmlState = State(PictureTypes.SASDate, {}, Range(21915, 22280, "%Y"))
         Dim shown As Date() = Nothing
         Run(task, NewConsumer(Nothing), Nothing,
             Sub(wizard)
@@ -128,5 +138,39 @@ Public Class PicFormatTests
                 Press(editor, "btnCancel")
             End Sub)
         Assert.Equal({New Date(2020, 1, 1), New Date(2020, 12, 31)}, shown)
+    End Sub
+
+    ''' <summary>The Formatted Value column of the Test dialog opened on the wizard's second page.</summary>
+    Private Shared Function FormattedTestValues(ByVal savedState As String) As String()
+        Dim task As New PicFormat()
+        task.XmlState = savedState
+        Dim shown As String() = Nothing
+        Run(task, NewConsumer(Nothing), Nothing,
+            Sub(wizard)
+                Press(wizard, "btnTest")
+                Press(wizard, "btnCancel")
+            End Sub,
+            Sub(test)
+                shown = CType(Find(test, "lvwTestValues"), ListView).Items.Cast(Of ListViewItem)().Select(Function(item) item.SubItems(1).Text).ToArray()
+                Press(test, "btnClose")
+            End Sub)
+        Return shown
+    End Function
+
+    <Fact>
+    Public Sub TheTestDialogShowsEachValueThroughThePictureAsDefined()
+        Dim negative As RangeItem = Range(Nothing, 0, "000,009.99")
+        negative.IncludeEndValue = False
+        negative.UsePrefix = True
+        negative.Prefix = "-"
+        Dim units As RangeItem = Range(0, 1000, "000,009.99")
+        units.IncludeEndValue = False
+        Dim thousands As RangeItem = Range(1000, Nothing, "00,009K")
+        thousands.UseMultiplier = True
+        thousands.Multiplier = 0.001
+        Assert.Equal({"2,500K", "123.45", "-12.30", "0.00"}, FormattedTestValues(State(PictureTypes.Numeric, {2500000, 123.45, -12.3, 0}, negative, units, thousands)))
+
+        ' 15DEC2026 falls in the range; 01JAN1960 falls to the OTHER entry written for date pictures.
+        Assert.Equal({"15.12.2026", "01Jan1960"}, FormattedTestValues(State(PictureTypes.SASDate, {24455, 0}, Range(24000, 25000, "%0d.%0m.%Y"))))
     End Sub
 End Class

@@ -203,6 +203,7 @@ Public Class DefinitionPanel
 
             If rangeItem.IsUndefinedRange Then
                 'No change, nothing more needs to happen. 
+                re.Dispose()
                 Return
             End If
 
@@ -281,6 +282,7 @@ Public Class DefinitionPanel
         End If
 
 
+        re.Dispose()
     End Sub
 
     Private Sub lvwRanges_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwRanges.SelectedIndexChanged
@@ -443,6 +445,7 @@ Public Class DefinitionPanel
 
             UpdateButtonStates()
         End If
+        re.Dispose()
     End Sub
 
     Private Sub btnRemoveMask_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnRemoveMask.Click
@@ -531,6 +534,7 @@ Public Class DefinitionPanel
         ' Test values edited in the dialog are read back, so they persist and are returned by
         ' DefinitionParams.
         _TestValues = tr.TestValues
+        tr.Dispose()
 
 
     End Sub

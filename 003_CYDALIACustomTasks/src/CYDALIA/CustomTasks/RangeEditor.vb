@@ -699,6 +699,7 @@ Public Class RangeEditor
     Private Sub btnMaskStringHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMaskStringHelp.Click
         Dim frmHelp As New RangesHelpForm
         frmHelp.ShowDialog(Me)
+        frmHelp.Dispose()
     End Sub
 
     Private Sub btnMaskStringInsertCode_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMaskStringInsertCode.Click

@@ -10,7 +10,7 @@ Namespace CYDALIA.CustomTasks
         Private Const HelpText As String =
             "A mask is the template a value is written with." & vbCrLf & vbCrLf &
             "Numeric pictures" & vbCrLf &
-            "  0   a digit selector: shows a digit, a leading zero as a space" & vbCrLf &
+            "  0   a digit selector: shows a digit, a leading zero is left out" & vbCrLf &
             "  9   a digit selector: shows a digit, a leading zero as 0" & vbCrLf &
             "  Any other character is written as it stands, for example 000,009.99." & vbCrLf &
             "  The multiplier scales the value before it is written; the prefix goes before it," & vbCrLf &
