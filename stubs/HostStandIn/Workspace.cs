@@ -33,15 +33,18 @@ namespace SAS
         /// <summary>A handle for each known format name; an error for each name never submitted.</summary>
         public void Load(Array formatTypes, Array formatNames, out Array handles, out Array errors)
         {
-            string[] names = formatNames.Cast<string>().ToArray();
-            handles = names.Select(n =>
+            List<int> ids = new List<int>();
+            List<string> failures = new List<string>();
+            foreach (string name in formatNames)
             {
                 PictureFormat format;
-                Formats.TryGetValue(n, out format);
+                if (!Formats.TryGetValue(name, out format))
+                    failures.Add("ERROR: The format " + name + " was not found or could not be loaded.");
                 loaded[nextHandle] = format;
-                return nextHandle++;
-            }).ToArray();
-            errors = names.Where(n => !Formats.ContainsKey(n)).Select(n => "ERROR: The format " + n + " was not found or could not be loaded.").ToArray();
+                ids.Add(nextHandle++);
+            }
+            handles = ids.ToArray();
+            errors = failures.ToArray();
         }
 
         /// <summary>values[i, j] written with the format of handles[i]; missing[i, j] nonzero marks a missing value.</summary>
