@@ -7,12 +7,15 @@ namespace ADODB
 {
     public enum CursorTypeEnum { adOpenUnspecified = -1, adOpenForwardOnly = 0, adOpenKeyset = 1, adOpenDynamic = 2, adOpenStatic = 3 }
 
+    public enum ObjectStateEnum { adStateClosed = 0, adStateOpen = 1 }
+
     public enum LockTypeEnum { adLockUnspecified = -1, adLockReadOnly = 1, adLockPessimistic = 2, adLockOptimistic = 3, adLockBatchOptimistic = 4 }
 
     public interface Connection
     {
         void Open(string ConnectionString, string UserID, string Password, int Options);
         void Close();
+        int State { get; }
     }
 
     public interface Recordset
@@ -31,9 +34,17 @@ namespace ADODB
             Workspace = Workspace.FromConnectionString(ConnectionString);
         }
 
+        /// <summary>As in ADO, closing a connection that is not open is an error.</summary>
         public void Close()
         {
+            if (Workspace == null)
+                throw new System.InvalidOperationException("Operation is not allowed when the object is closed.");
             Workspace = null;
+        }
+
+        public int State
+        {
+            get { return (int)(Workspace == null ? ObjectStateEnum.adStateClosed : ObjectStateEnum.adStateOpen); }
         }
     }
 

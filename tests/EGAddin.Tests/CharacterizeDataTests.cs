@@ -19,14 +19,29 @@ public class CharacterizeDataTests
             members = ((DataSet)grid.DataSource).Tables["data"].Rows.Cast<DataRow>().Select(r => (string)r["memname"]).ToArray();
             grid.CurrentCell = new DataGridCell(1, 0);
             chosen = form.Find<TextBox>("txtData").Text;
+            form.Find<TextBox>("txtData").Text = "CLASS";
             form.Press("btnOK");
         });
 
         Assert.Equal(new[] { "CLASS", "SALES" }, members);
         Assert.Equal("SALES", chosen);
         Assert.StartsWith("/* %charact(dsn=, lib=, catobs=)", output);
-        Assert.Contains("%mend charact;\n\n%charact(dsn=SALES,lib=SASHELP,catobs=30);\n\n", output);
+        Assert.Contains("%mend charact;\n\n%charact(dsn=CLASS,lib=SASHELP,catobs=30);\n\n", output);
         Assert.DoesNotContain("proc gchart", output);
+    }
+
+    [Fact]
+    public void AnotherServersLibraryListsThatServersTables()
+    {
+        string[] members = null;
+        HostRun.Run(new CharacterizeData(), HostRun.Consumer(null), null, form =>
+        {
+            form.Choose("cmbServers", "SASApp");
+            form.Choose("cmbLibs", "SALESLIB");
+            members = ((DataSet)form.Find<DataGrid>("dgMembers").DataSource).Tables["data"].Rows.Cast<DataRow>().Select(r => (string)r["memname"]).ToArray();
+            form.Press("btnCancel");
+        });
+        Assert.Equal(new[] { "TARGETS" }, members);
     }
 
     [Fact]

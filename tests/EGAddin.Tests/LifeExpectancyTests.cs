@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Net;
@@ -43,13 +44,24 @@ public class LifeExpectancyTests : IDisposable
     {
         string state = Path.GetTempFileName();
         File.Delete(state);
-        string output = HostRun.Run(new LifeExpectancy(), HostRun.Consumer(null), state, Choose(45, true, true));
+        // The cards are read by SAS list input, whatever decimal separator the user's locale has.
+        CultureInfo locale = CultureInfo.CurrentCulture;
+        CultureInfo.CurrentCulture = new CultureInfo("de-DE");
+        string output;
+        try
+        {
+            output = HostRun.Run(new LifeExpectancy(), HostRun.Consumer(null), state, Choose(45, true, true));
+        }
+        finally
+        {
+            CultureInfo.CurrentCulture = locale;
+        }
 
         Assert.StartsWith("/* Life Expectancy Table for Female - Age 45 */\n", output);
         Assert.Contains("DATA WORK.LEF45; \nlength Age 8 Alive 8 Dead 8 DieThatYear 8;\ninput Age Alive Dead DieThatYear; \ncards;\n45 100000 ", output);
         string[] cards = output.Split('\n').Where(l => l.Length > 0 && char.IsDigit(l[0])).ToArray();
         Assert.Equal(Enumerable.Range(45, 75).Select(a => a.ToString()), cards.Select(c => c.Split(' ')[0]));
-        Assert.All(cards, c => Assert.InRange(double.Parse(c.Split(' ')[3], System.Globalization.CultureInfo.InvariantCulture), 0, 1));
+        Assert.All(cards, c => Assert.InRange(double.Parse(c.Split(' ')[3], CultureInfo.InvariantCulture), 0, 1));
         Assert.Contains("\nRUN; \nPROC PRINT NOOBS LABEL;\n\n;\nRUN;\nOutput data 0: WORK.LEF45 (Life expectancy for Female, age 45) Ready", output);
 
         service.Close();

@@ -285,6 +285,7 @@ namespace EGAddin.CharacterizeData
             this.txtData.Size = new System.Drawing.Size(154, 20);
             this.txtData.TabIndex = 6;
             this.txtData.Text = "";
+            this.txtData.TextChanged += new System.EventHandler(this.txtData_TextChanged);
             // 
             // label3
             // 
@@ -415,9 +416,8 @@ namespace EGAddin.CharacterizeData
         }
 
         /// <summary>
-        /// The members are always read through the consumer's assigned server, not the server
-        /// picked in the combo; if there is no assigned server or workspace, the grid keeps its old
-        /// contents.
+        /// The members are read through the server picked in the combo, the one the library list
+        /// came from; if that server has no workspace, the grid keeps its old contents.
         /// </summary>
         private void PopulateDatasetList(string libname)
         {
@@ -425,10 +425,10 @@ namespace EGAddin.CharacterizeData
 			string currAssignedServer = "";
 			IWorkspace assignedWorkspace = null;
 			
-			// Get the currently assigned servername and workspace.
+			// Get the selected servername and its workspace.
 			try
 			{
-				currAssignedServer = consumer.AssignedServer;
+				currAssignedServer = cmbServers.SelectedItem.ToString();
 				assignedWorkspace = consumer.Workspace(currAssignedServer) as IWorkspace;
 			}
 			catch (Exception e)
@@ -461,12 +461,15 @@ namespace EGAddin.CharacterizeData
                 }
                 catch
                 {
+                    // No members are shown rather than those of the previous library.
+                    dgMembers.DataSource = null;
                 }
                 finally
                 {
-                    // Closing in finally releases the connection even when opening or filling
-                    // fails and the catch discards the error.
-                    dsn.Close();
+                    // Closing in finally releases the connection when filling fails; a connection
+                    // that never opened cannot be closed.
+                    if (dsn.State == (int)ObjectStateEnum.adStateOpen)
+                        dsn.Close();
                 }
             }
         }
@@ -548,6 +551,12 @@ namespace EGAddin.CharacterizeData
             }
         }
 
+
+        private void txtData_TextChanged(object sender, System.EventArgs e)
+        {
+            // A name typed into the box is the data set chosen, as is one picked in the grid.
+            dataset = txtData.Text;
+        }
 
         private void txtCatobs_TextChanged(object sender, System.EventArgs e)
         {

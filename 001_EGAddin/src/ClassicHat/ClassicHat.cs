@@ -341,13 +341,15 @@ namespace EGAddin.ClassicHat
 			classichatForm.HatSize = hatsize;
 
 			// A cancelled dialog leaves hatsize unchanged.
-			if (classichatForm.ShowDialog() == System.Windows.Forms.DialogResult.OK)
+			if (classichatForm.ShowDialog(Owner) == System.Windows.Forms.DialogResult.OK)
 			{
 				hatsize = classichatForm.HatSize;
+				classichatForm.Dispose();
 				return ShowResult.OK;
 			}
 			else
 			{
+				classichatForm.Dispose();
 				return ShowResult.Cancel;	// Dialog was cancelled.
 			}
 		}

@@ -338,11 +338,13 @@ namespace EGAddin.Contents
                 ignorecase = form.IgnoreCase;
                 details = form.ShowDetails;
                 output = form.OutputFormat;
+                form.Dispose();
                 return ShowResult.OK;
             }
             else
             {
                 // user cancelled the dialog.
+                form.Dispose();
                 return ShowResult.Cancel;
             }
         }

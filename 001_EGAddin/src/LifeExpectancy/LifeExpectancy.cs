@@ -322,17 +322,19 @@ namespace EGAddin.LifeExpectancy
             form.ShowReport = bShowReport;
 
             // Settings are copied back only on OK.
-            if (DialogResult.OK == form.ShowDialog())
+            if (DialogResult.OK == form.ShowDialog(Owner))
             {
                 // update our settings
                 age = form.Age;
                 gender = form.Gender;
                 bShowReport = form.ShowReport;
+                form.Dispose();
                 return ShowResult.OK;
             }
             else
             {
                 // user cancelled the dialog.
+                form.Dispose();
                 return ShowResult.Cancel;
             }
         }
@@ -382,8 +384,8 @@ namespace EGAddin.LifeExpectancy
                             // probability no greater than 1.
                             double ddt = (d.DieThatYear > 1d) ? 1d : d.DieThatYear;
                             // One card per age: Age Alive Dead DieThatYear, space separated, in
-                            // the order of the INPUT statement.
-                            sb.AppendFormat("{0} {1} {2} {3} {4}", d.Age, d.Alive, d.Dead, ddt, Environment.NewLine);
+                            // the order of the INPUT statement, with the point that SAS reads.
+                            sb.AppendFormat(System.Globalization.CultureInfo.InvariantCulture, "{0} {1} {2} {3} {4}", d.Age, d.Alive, d.Dead, ddt, Environment.NewLine);
                         }
                     }
                     else
