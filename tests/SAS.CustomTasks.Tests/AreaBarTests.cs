@@ -39,6 +39,25 @@ public class AreaBarTests
     }
 
     [Fact]
+    public void WithNoAssignedServerTheFirstIsChosenAndAnotherServersTablesAreListed()
+    {
+        var consumer = HostRun.Consumer(null);
+        consumer.AssignedServer = "";
+        string server = null;
+        string[] tables = null;
+        HostRun.Run(new AreaBar(), consumer, null, form =>
+        {
+            server = form.Find<ComboBox>("cmbServers").Text;
+            form.Choose("cmbServers", "SASApp");
+            form.Choose("cmbLibs", "SALESLIB");
+            tables = form.Items("cmbDatasets");
+            form.Press("btnCancel");
+        });
+        Assert.Equal("Local", server);
+        Assert.Equal(new[] { "TARGETS" }, tables);
+    }
+
+    [Fact]
     public void TheRoleListsComeFromTheTablesColumnsAndARoleMayNotRepeatAnother()
     {
         string[] categories = null, responses = null;

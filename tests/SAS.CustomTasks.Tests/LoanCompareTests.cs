@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using System.Windows.Forms;
 using SAS.CustomTasks.LoanCompare;
 using Xunit;
@@ -16,7 +17,9 @@ public class LoanCompareTests
     [Fact]
     public void TwoLoansGiveTheirStatementsAndTheComparison()
     {
-        string output = HostRun.Run(new LoanCompare(), HostRun.Consumer(null), null, form =>
+        string state = Path.GetTempFileName();
+        File.Delete(state);
+        string output = HostRun.Run(new LoanCompare(), HostRun.Consumer(null), state, form =>
         {
             form.Find<NumericUpDown>("nudNumLoans").Value = 2;
             SetLoan(form, 1, 100000, 6.5m, 360, new DateTime(2027, 1, 15));
@@ -25,6 +28,9 @@ public class LoanCompareTests
         });
         Assert.Equal("proc loan;\n\tfixed amount=100000 rate=6.5 life=360 start=2027:1 label='Loan 1';\n" +
             "\tfixed amount=150000.5 rate=5.25 life=180 start=2027:3 label='Loan 2';\n\tcompare;\n\n\n", output);
+
+        string reopened = HostRun.Run(new LoanCompare(), HostRun.Consumer(null), state, form => form.Press("btnOK"));
+        Assert.Equal(output, reopened);
     }
 
     [Fact]
@@ -55,6 +61,7 @@ public class LoanCompareTests
         Assert.DoesNotContain("Loan 2", output);
         Assert.Contains("set work.pfj;", output);
         Assert.Equal("<LoanCompare><BasicInfoFlag>False</BasicInfoFlag><AmortTableFlag>True</AmortTableFlag><CompareFlag>False</CompareFlag>" +
-            "<PayGraphFlag>True</PayGraphFlag><NumLoans>1</NumLoans></LoanCompare>", task.XmlState);
+            "<PayGraphFlag>True</PayGraphFlag><NumLoans>1</NumLoans><Loan1Code>" + task.sLoan1Code + "</Loan1Code><Loan2Code /><Loan3Code /><Loan4Code /><StartL1>",
+            task.XmlState.Substring(0, task.XmlState.IndexOf("<StartL1>") + 9));
     }
 }

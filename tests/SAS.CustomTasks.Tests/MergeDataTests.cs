@@ -40,6 +40,20 @@ public class MergeDataTests
         restored.XmlState = File.ReadAllText(state);
         Assert.Equal(new[] { "ID", "MYLIB", "JOINED", "CommonVariable" },
             new[] { restored.sID, restored.sOutputLibrary, restored.sOutputMemberName, restored.MergeType.ToString() });
+
+        // Reopened on the same two tables, the whole common variable list is offered again.
+        var consumer = HostRun.Consumer("Local:MYLIB.CUSTOMERS");
+        consumer.AddInputData(new HostStandIn.TaskData(HostStandIn.Consumer.DefaultDataRoot, "Local", "MYLIB", "ORDERS"));
+        string[] variables = null;
+        string chosen = null;
+        HostRun.Run(new MergeDataTask(), consumer, state, form =>
+        {
+            variables = form.Items("CommonMergeVariableComboBox");
+            chosen = form.Find<ComboBox>("CommonMergeVariableComboBox").Text;
+            form.Press("btnCancel");
+        });
+        Assert.Equal(new[] { "ID", "City" }, variables);
+        Assert.Equal("ID", chosen);
     }
 
     [Fact]

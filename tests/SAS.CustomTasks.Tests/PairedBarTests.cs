@@ -26,15 +26,20 @@ public class PairedBarTests
             form.Press("btnColor1");
             form.Find<NumericUpDown>("nudRefMax").Value = 200;
             form.Find<NumericUpDown>("nudIntervals").Value = 4;
-            form.Find<TextBox>("txtTitle").Text = "Revenue and cost";
+            form.Find<TextBox>("txtTitle").Text = "Sam's revenue (and cost";
+            form.Find<TextBox>("txtFootnote").Text = "In \"dollars\")";
             form.Find<CheckBox>("chk3D").Checked = true;
             form.Press("btnOK");
         }, AcceptColour);
 
         Assert.StartsWith("%let _MYDATA=SASHELP.SALES;\n%let _MYCHARTVAR=Region;\n%let _MGROUP1VAL=Revenue;\n%let _MGROUP2VAL=Cost;\n" +
-            "%let _TITLE_TEXT=%STR(Revenue and cost);\n", output);
+            "%let _TITLE_TEXT=%STR(Sam%'s revenue %(and cost);\n%let _FOOTNOTE_TEXT=%STR(In %\"dollars%\"%));\n", output);
         Assert.Contains("%let _GROUP1_COLOR=CXC81005;\n%let _GROUP2_COLOR=CX00CCFF;\n%let _MAX_REF_VALUE=200;\n%let _REF_INTERVAL=50;\n" +
             "%let _BAR_TYPE=HBAR3D;\n/* Paired-bar chart", output);
+
+        PairedBar restored = new PairedBar();
+        restored.XmlState = task.XmlState;
+        Assert.True(restored.b3D);
     }
 
     [Fact]

@@ -140,7 +140,9 @@ namespace SAS.CustomTasks.AreaBar
 
 			// Fields change only on OK; on cancel the earlier settings stay as they were and the
 			// task is not run.
-			if(DialogResult.OK == frm.ShowDialog())
+			DialogResult result = frm.ShowDialog(Owner);
+			frm.Dispose();
+			if(DialogResult.OK == result)
 			{
 				server = frm.CurrentServer;
 				library = frm.Library;

@@ -528,7 +528,12 @@ namespace SAS.CustomTasks.AreaBar
 				}
 			}
 
-			// This throws if no item is selected, which happens when AssignedServer is empty.
+			// With no assigned server, or one that is not listed, the first server is used.
+			if (cmbServers.SelectedItem == null)
+			{
+				cmbServers.SelectedIndex = 0;
+				bUpdate = true;
+			}
 			currServer = cmbServers.SelectedItem.ToString();
 
 			rbSumWidth.Checked = (wstat == "SUM");
@@ -556,9 +561,10 @@ namespace SAS.CustomTasks.AreaBar
 					InitializeUI();
 				}
 
-				currServer = cmbServers.SelectedItem.ToString();
-
 				PopulateLibraryList();
+
+				// currServer changes only once the libraries load, so the catch can go back to it.
+				currServer = cmbServers.SelectedItem.ToString();
 
 				SASCodeValidity();
 			}
@@ -745,7 +751,7 @@ namespace SAS.CustomTasks.AreaBar
 			Workspace workspace = null;
 			try 
 			{
-				cserver = consumer.AssignedServer;
+				cserver = cmbServers.SelectedItem.ToString();
 				workspace = consumer.Workspace(cserver) as Workspace;
 			} 
 			catch (Exception e) 
@@ -814,7 +820,7 @@ namespace SAS.CustomTasks.AreaBar
 
 			try 
 			{
-				cserver = consumer.AssignedServer;
+				cserver = cmbServers.SelectedItem.ToString();
 				workspace = consumer.Workspace(cserver) as Workspace;
 			} 
 			catch (Exception e) 

@@ -179,7 +179,9 @@ namespace SAS.CustomTasks.LoanCompare
             f.Text          = sLabel; // This should normally be the same as what is seen in the task tree.
             f.taskModel     = this;   // Make the task known to the dialog box so that it knows where to get the current state of the task.
 
-            if (System.Windows.Forms.DialogResult.OK == f.ShowDialog())
+            System.Windows.Forms.DialogResult result = f.ShowDialog(Owner);
+            f.Dispose();
+            if (System.Windows.Forms.DialogResult.OK == result)
                 return ShowResult.OK;
             return ShowResult.Cancel;
         }
@@ -336,9 +338,16 @@ namespace SAS.CustomTasks.LoanCompare
             xw.WriteElementString("AmortTableFlag", bAmortTable.ToString());
             xw.WriteElementString("CompareFlag", bCompare.ToString());
             xw.WriteElementString("PayGraphFlag", bPayGraph.ToString());
-            // Only the flags and the loan count are saved; the per-loan code strings and start
-            // dates are left out of the saved state.
+            // The loan count, then each loan's code string and start date.
             xw.WriteElementString("NumLoans", iNumLoans.ToString());
+            xw.WriteElementString("Loan1Code", sLoan1Code);
+            xw.WriteElementString("Loan2Code", sLoan2Code);
+            xw.WriteElementString("Loan3Code", sLoan3Code);
+            xw.WriteElementString("Loan4Code", sLoan4Code);
+            xw.WriteElementString("StartL1", System.Xml.XmlConvert.ToString(dtpStartL1, System.Xml.XmlDateTimeSerializationMode.RoundtripKind));
+            xw.WriteElementString("StartL2", System.Xml.XmlConvert.ToString(dtpStartL2, System.Xml.XmlDateTimeSerializationMode.RoundtripKind));
+            xw.WriteElementString("StartL3", System.Xml.XmlConvert.ToString(dtpStartL3, System.Xml.XmlDateTimeSerializationMode.RoundtripKind));
+            xw.WriteElementString("StartL4", System.Xml.XmlConvert.ToString(dtpStartL4, System.Xml.XmlDateTimeSerializationMode.RoundtripKind));
             xw.WriteEndElement();
             xw.Close();
 
@@ -382,6 +391,14 @@ namespace SAS.CustomTasks.LoanCompare
                     // swallows it, so fields assigned before the failure keep their new values
                     // while the rest keep their old ones.
                     iNumLoans   = Convert.ToInt32(xr.ReadElementString("NumLoans"));
+                    sLoan1Code  = xr.ReadElementString("Loan1Code");
+                    sLoan2Code  = xr.ReadElementString("Loan2Code");
+                    sLoan3Code  = xr.ReadElementString("Loan3Code");
+                    sLoan4Code  = xr.ReadElementString("Loan4Code");
+                    dtpStartL1  = System.Xml.XmlConvert.ToDateTime(xr.ReadElementString("StartL1"), System.Xml.XmlDateTimeSerializationMode.RoundtripKind);
+                    dtpStartL2  = System.Xml.XmlConvert.ToDateTime(xr.ReadElementString("StartL2"), System.Xml.XmlDateTimeSerializationMode.RoundtripKind);
+                    dtpStartL3  = System.Xml.XmlConvert.ToDateTime(xr.ReadElementString("StartL3"), System.Xml.XmlDateTimeSerializationMode.RoundtripKind);
+                    dtpStartL4  = System.Xml.XmlConvert.ToDateTime(xr.ReadElementString("StartL4"), System.Xml.XmlDateTimeSerializationMode.RoundtripKind);
                     xr.ReadEndElement();
                     xr.Close();
 

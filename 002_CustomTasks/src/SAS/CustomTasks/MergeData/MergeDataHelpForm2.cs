@@ -39,6 +39,7 @@ namespace SAS.CustomTasks.MergeData
       // The stream is read once here and not kept, so the loaded text is the only copy the form
       // holds.
       HelpRichTextBox.LoadFile(myStream, RichTextBoxStreamType.RichText);
+      myStream.Close();
     }
 
     /// <summary>

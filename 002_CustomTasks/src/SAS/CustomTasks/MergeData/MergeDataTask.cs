@@ -737,8 +737,10 @@ namespace SAS.CustomTasks.MergeData
       form.Text = sLabel;
       form.Consumer = consumer;
       form.taskModel = this;
-      // Whether OK or Cancel, the form is not disposed here.
-      if (form.ShowDialog() == DialogResult.OK)
+      // Whether OK or Cancel, the form is disposed once closed.
+      DialogResult result = form.ShowDialog(Owner);
+      form.Dispose();
+      if (result == DialogResult.OK)
       {
         return ShowResult.OK;
       }

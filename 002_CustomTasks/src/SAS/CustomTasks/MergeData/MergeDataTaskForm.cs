@@ -607,6 +607,7 @@ namespace SAS.CustomTasks.MergeData
 							ISASTaskDataColumn sgc = td.Accessor.ColumnInfoByIndex(d);
 							MatchVariableName.Add(sgc.Name);
 						}
+						td.Accessor.Close();
 					}
 					else
 					{
@@ -624,6 +625,7 @@ namespace SAS.CustomTasks.MergeData
 									NewMatchVariableName.Add(NameToCompare);
 							}
 						}
+						td.Accessor.Close();
 
 						// Check if any variable matched the first table.
 						if (NewMatchVariableName.Count == 0)
@@ -721,14 +723,18 @@ namespace SAS.CustomTasks.MergeData
 					this.DataToMergeListBox.Items.Add(c.InputData[i].File.ToString());
 			}
 
-			// Only the saved variable is restored, as the single item at index 0. Selecting it
+			// The common variables of the listed tables are offered again, and the saved variable
+			// is selected among them; one that is not common is added to the list. Selecting it
 			// raises SelectedIndexChanged, which writes the same value back to sID.
-			if (taskModel.sID!="")	// if is a common merge variable selection, add it
+			string savedID = taskModel.sID;
+			UpdateCommonMergeVariableComboBox();
+			if (savedID!="")	// if is a common merge variable selection, add it
 			{
 				try
 				{
-					this.CommonMergeVariableComboBox.Items.Add(this.taskModel.sID);
-					this.CommonMergeVariableComboBox.SelectedIndex = 0;	// set our cbox to this value
+					if (!this.CommonMergeVariableComboBox.Items.Contains(savedID))
+						this.CommonMergeVariableComboBox.Items.Add(savedID);
+					this.CommonMergeVariableComboBox.SelectedItem = savedID;	// set our cbox to this value
 				}
 				catch
 				{}
@@ -935,6 +941,7 @@ namespace SAS.CustomTasks.MergeData
 		{
 			MergeDataHelpForm2 mdhf = new MergeDataHelpForm2();
 			mdhf.ShowDialog(); 
+			mdhf.Dispose();
 		}
 		#endregion
  

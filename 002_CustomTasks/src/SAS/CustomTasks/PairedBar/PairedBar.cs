@@ -358,11 +358,11 @@ namespace SAS.CustomTasks.PairedBar
 					this.sGroup2Var  
 					); 
  
-				// The title and footnote go into %STR() unchanged; no quoting or escaping is added
-				// to the user's text.
-				string sTITLE = string.Format("%let _TITLE_TEXT=%STR({0});\r\n", this.sTitle); 
+				// Within %STR() each quote and parenthesis of the user's text is marked with %, so
+				// that one left unmatched does not end the statement.
+				string sTITLE = string.Format("%let _TITLE_TEXT=%STR({0});\r\n", System.Text.RegularExpressions.Regex.Replace(this.sTitle, "['\"()]", "%$0")); 
 
-				string sFOOTNOTE = string.Format("%let _FOOTNOTE_TEXT=%STR({0});\r\n", this.sFootnote);
+				string sFOOTNOTE = string.Format("%let _FOOTNOTE_TEXT=%STR({0});\r\n", System.Text.RegularExpressions.Regex.Replace(this.sFootnote, "['\"()]", "%$0"));
 
 				string sCOLORS = string.Format("%let _GROUP1_COLOR={0};\r\n%let _GROUP2_COLOR={1};\r\n",  
 					this.sClr1, this.sClr2 
@@ -412,7 +412,9 @@ namespace SAS.CustomTasks.PairedBar
 			formPairedBar.taskModel = this;  
  
 			// Show the custom task's properties form as a modal window  
-			if ( formPairedBar.ShowDialog() == DialogResult.OK )  
+			DialogResult result = formPairedBar.ShowDialog( Owner );
+			formPairedBar.Dispose();
+			if ( result == DialogResult.OK )  
 				return ShowResult.RunNow; 
 			else 
 				return ShowResult.Canceled; 
@@ -441,8 +443,8 @@ namespace SAS.CustomTasks.PairedBar
  		#region Private methods
 
 		/// <summary>
-		/// The element order here defines the format that ReadXML expects. b3D and sDataSource are
-		/// not written. The data source is set again by Connect on each connection.
+		/// The element order here defines the format that ReadXML expects. sDataSource is not
+		/// written. The data source is set again by Connect on each connection.
 		/// </summary>
 		private string WriteXML() 
 		{ 
@@ -465,6 +467,7 @@ namespace SAS.CustomTasks.PairedBar
 			tw.WriteElementString("RefIntervals", this.iIntervals.ToString() ); 
 			tw.WriteElementString("Title", this.sTitle); 
 			tw.WriteElementString("Footnote", this.sFootnote); 
+			tw.WriteElementString("Bar3D", this.b3D.ToString() ); 
  
 			tw.WriteEndElement(); 
 			// Close flushes the writer, so sw holds the complete document before it is returned.
@@ -517,6 +520,7 @@ namespace SAS.CustomTasks.PairedBar
 					this.iIntervals = Convert.ToInt32( tr.ReadElementString("RefIntervals") ); 
 					this.sTitle = tr.ReadElementString("Title"); 
 					this.sFootnote = tr.ReadElementString("Footnote"); 
+					this.b3D = Convert.ToBoolean( tr.ReadElementString("Bar3D") ); 
  
 					tr.ReadEndElement(); 
 					tr.Close(); 
