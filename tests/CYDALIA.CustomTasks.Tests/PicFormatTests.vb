@@ -173,4 +173,81 @@ Public Class PicFormatTests
         ' 15DEC2026 falls in the range; 01JAN1960 falls to the OTHER entry written for date pictures.
         Assert.Equal({"15.12.2026", "01Jan1960"}, FormattedTestValues(State(PictureTypes.SASDate, {24455, 0}, Range(24000, 25000, "%0d.%0m.%Y"))))
     End Sub
+
+    <Fact>
+    Public Sub NumbersTooLargeForAnIntegerAreAnsweredNotThrown()
+        Dim added As String() = Nothing
+        Run(New PicFormat(), NewConsumer(Nothing), Nothing,
+            Sub(wizard)
+                Find(wizard, "txtFormatName").Text = "F"
+                Press(wizard, "btnNext")
+                Press(wizard, "btnAddMask")
+                added = CType(Find(wizard, "lvwRanges"), ListView).Items.Cast(Of ListViewItem)().Select(Function(item) item.Text).ToArray()
+                Press(wizard, "btnBack")
+                CType(Find(wizard, "chkUseDefaultWidth"), CheckBox).Checked = True
+                ' A trailing sign and a number past Integer's range each get the width message.
+                For Each typed As String In {"5-", "99999999999"}
+                    Find(wizard, "txtDefaultWidth").Text = typed
+                    Find(wizard, "txtDefaultWidth").Focus()
+                    Find(wizard, "txtFormatName").Focus()
+                Next
+                Find(wizard, "txtDefaultWidth").Text = "8"
+                Find(wizard, "txtFormatName").Focus()
+                Press(wizard, "btnCancel")
+            End Sub,
+            Sub(editor)
+                CType(Find(editor, "optUseStartValue"), RadioButton).Checked = True
+                Find(editor, "txtStartValue").Text = "12345678901"
+                Find(editor, "txtStartValue").Focus()
+                Find(editor, "txtMaskString").Focus()
+                Find(editor, "txtMaskString").Text = "9"
+                Find(editor, "btnAdd").Focus()
+                Press(editor, "btnAdd")
+            End Sub)
+        Assert.Equal({"Low", "12345678901"}, added)
+        Assert.Equal({"Default Width Error", "Default Width Error"}, Opened)
+    End Sub
+
+    <Fact>
+    Public Sub WidthsFromOutsideOneToFortyAreRefused()
+        Dim refuse = Function(params As GeneralParameters) Assert.Throws(Of ArgumentOutOfRangeException)(
+            Sub()
+                Dim panel As New GeneralPanel()
+                panel.GeneralParams = params
+            End Sub)
+        Assert.Equal("DefaultWidth", refuse(New GeneralParameters With {.DefaultWidth = 50}).ParamName)
+        refuse.Invoke(New GeneralParameters With {.MinimumWidth = 0})
+        refuse.Invoke(New GeneralParameters With {.MaximumWidth = 50})
+    End Sub
+
+    <Fact>
+    Public Sub UnderACommaLocaleNumbersReachTheBoxesInTheFormTheyAreReadIn()
+        Dim locale As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
+        Globalization.CultureInfo.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim task As New PicFormat()
+            task.XmlState = State(PictureTypes.Numeric, {123.45}, Range(1.5, 2.5, "9.9"))
+            Dim bounds As String() = Nothing, testValue As String = Nothing
+            Run(task, NewConsumer(Nothing), Nothing,
+                Sub(wizard)
+                    CType(Find(wizard, "lvwRanges"), ListView).Items(0).Selected = True
+                    Press(wizard, "btnModifyMask")
+                    Press(wizard, "btnTest")
+                    Press(wizard, "btnCancel")
+                End Sub,
+                Sub(editor)
+                    bounds = {Find(editor, "txtStartValue").Text, Find(editor, "txtEndValue").Text}
+                    Press(editor, "btnCancel")
+                End Sub,
+                Sub(test)
+                    CType(Find(test, "lvwTestValues"), ListView).Items(0).Selected = True
+                    testValue = Find(test, "txtTestValue").Text
+                    Press(test, "btnClose")
+                End Sub)
+            Assert.Equal({"1.5", "2.5"}, bounds)
+            Assert.Equal("123.45", testValue)
+        Finally
+            Globalization.CultureInfo.CurrentCulture = locale
+        End Try
+    End Sub
 End Class

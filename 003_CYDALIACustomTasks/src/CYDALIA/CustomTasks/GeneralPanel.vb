@@ -21,7 +21,7 @@ Public Class GeneralPanel
         'Add any initialization after the InitializeComponent() call
 
         'Supply some explicit values to initially get the panel started
-        combPictureType.SelectedItem = 0
+        combPictureType.SelectedIndex = 0
         txtFormatName.Text = String.Empty
         txtDefaultWidth.Text = String.Empty
         ' The field initializers have already run, so the boxes start at 1 and 40 even though they
@@ -172,6 +172,7 @@ Public Class GeneralPanel
         ' _ServerName set earlier.
         LoadServers(_Consumer.AssignedServer.Trim)
 
+        MyBase.OnLoad(e)
     End Sub
 
     'Event handler for the Format Name text box.
@@ -253,8 +254,9 @@ Public Class GeneralPanel
             Exit Sub
         End If
 
-        ' Text such as "+05" passes the pattern and parses to 5.
-        tmpDefaultWidth = Integer.Parse(txtVal, Globalization.NumberStyles.Integer)
+        ' Text such as "+05" passes the pattern and parses to 5, "5-" to -5; a number too large for
+        ' an Integer becomes 0. Both are then out of range.
+        If Not Integer.TryParse(txtVal, Globalization.NumberStyles.Integer Or Globalization.NumberStyles.AllowTrailingSign, Globalization.CultureInfo.InvariantCulture, tmpDefaultWidth) Then tmpDefaultWidth = 0
 
         If tmpDefaultWidth < 1 Or tmpDefaultWidth > 40 Then
             e.Cancel = True
@@ -319,7 +321,7 @@ Public Class GeneralPanel
             Exit Sub
         End If
 
-        tmpMinimumWidth = Integer.Parse(txtVal, Globalization.NumberStyles.Integer)
+        If Not Integer.TryParse(txtVal, Globalization.NumberStyles.Integer Or Globalization.NumberStyles.AllowTrailingSign, Globalization.CultureInfo.InvariantCulture, tmpMinimumWidth) Then tmpMinimumWidth = 0
 
         If tmpMinimumWidth < 1 Or tmpMinimumWidth > 40 Then
             e.Cancel = True
@@ -380,7 +382,7 @@ Public Class GeneralPanel
             Exit Sub
         End If
 
-        tmpMaximumWidth = Integer.Parse(txtVal, Globalization.NumberStyles.Integer)
+        If Not Integer.TryParse(txtVal, Globalization.NumberStyles.Integer Or Globalization.NumberStyles.AllowTrailingSign, Globalization.CultureInfo.InvariantCulture, tmpMaximumWidth) Then tmpMaximumWidth = 0
 
         If tmpMaximumWidth < 1 Or tmpMaximumWidth > 40 Then
             e.Cancel = True
@@ -516,7 +518,7 @@ Public Class GeneralPanel
                             If i >= 10000 Then
                                 combLibrary.SelectedIndex = i - 10000
                             Else
-                                _LibraryName = combLibrary.SelectedText
+                                _LibraryName = combLibrary.Text
                             End If
                         End If
                     Else
@@ -672,9 +674,9 @@ Public Class GeneralPanel
             'Set values for DefaultWidth
             chkUseDefaultWidth.Checked = Value.UseDefaultWidth
 
-            'If the _DefaultWidth is outside the range, all bets are off on 
+            'If the new DefaultWidth is outside the range, all bets are off on 
             'expectations of proper functionality and the user is warned
-            If _DefaultWidth < 1 Or _DefaultWidth > MAXIMUM_WidthValue Then
+            If Value.DefaultWidth < 1 Or Value.DefaultWidth > MAXIMUM_WidthValue Then
                 ' An exception here leaves the name, picture type, server and library already
                 ' applied.
                 Throw New System.ArgumentOutOfRangeException("DefaultWidth", Value.DefaultWidth, _
@@ -715,9 +717,9 @@ Public Class GeneralPanel
             'Set values for MinimumWidth
             chkUseMinimumWidth.Checked = Value.UseMinimumWidth
 
-            'If the _MinimumWidth is outside the range, all bets are off on 
+            'If the new MinimumWidth is outside the range, all bets are off on 
             'expectations of proper functionality and the user is warned
-            If _MinimumWidth < 1 Or _MinimumWidth > MAXIMUM_WidthValue Then
+            If Value.MinimumWidth < 1 Or Value.MinimumWidth > MAXIMUM_WidthValue Then
                 Throw New System.ArgumentOutOfRangeException("MinimumWidth", Value.MinimumWidth, _
                     "The Minimum Width property value must be between 1 and " & _
                     MAXIMUM_WidthValue.ToString)
@@ -750,9 +752,9 @@ Public Class GeneralPanel
             'Set values for MaximumWidth
             chkUseMaximumWidth.Checked = Value.UseMaximumWidth
 
-            'If the _MaximumWidth is outside the range, all bets are off on 
+            'If the new MaximumWidth is outside the range, all bets are off on 
             'expectations of proper functionality and the user is warned
-            If _MaximumWidth < 1 Or _MaximumWidth > MAXIMUM_WidthValue Then
+            If Value.MaximumWidth < 1 Or Value.MaximumWidth > MAXIMUM_WidthValue Then
                 Throw New System.ArgumentOutOfRangeException("MaximumWidth", Value.MaximumWidth, _
                     "The Maximum Width property value must be between 1 and " & _
                     MAXIMUM_WidthValue.ToString)
@@ -928,9 +930,8 @@ Public Class GeneralPanel
         combLibrary.Items.Clear()
         For Each _tmpLibraryName In _tmpML
             combLibrary.Items.Add(_tmpLibraryName.Trim)
-            ' _LibraryName is compared with the upper-cased item, so a saved name matches only
-            ' when it is held in upper case.
-            If _tmpLibraryName.Trim.ToUpper = _LibraryName Then
+            ' Names are compared in upper case, so a saved name matches whatever its case.
+            If _tmpLibraryName.Trim.ToUpper = _LibraryName.ToUpper Then
                 _tmpNewLibraryIdx = combLibrary.Items.Count - 1
             End If
             If _tmpLibraryName.Trim.ToUpper = "WORK" Then

@@ -245,6 +245,7 @@ Namespace CYDALIA.CustomTasks
 				GeneralParams = dlg.GeneralParams
 				DefinitionParams = dlg.DefinitionParams
 				CurrentPage = dlg.CurrentPage
+				dlg.Dispose()
 
 				' Since the Add-in is "assigned to a server", we need to change the server name used by the consumer
 				' to agree with the server selected in the Add-in.
@@ -253,6 +254,7 @@ Namespace CYDALIA.CustomTasks
 				Return ShowResult.RunNow
 			End If
 
+			dlg.Dispose()
 			Return ShowResult.Canceled
 		End Function
 
@@ -491,7 +493,7 @@ Namespace CYDALIA.CustomTasks
 				writer.WriteElementString("UseFillChar", XmlConvert.ToString(item.UseFillChar))
 				writer.WriteElementString("FillChar", CStr(item.FillChar))
 				writer.WriteElementString("UseMultiplier", XmlConvert.ToString(item.UseMultiplier))
-				writer.WriteElementString("Multiplier", CStr(item.Multiplier))
+				writer.WriteElementString("Multiplier", XmlConvert.ToString(item.Multiplier))
 				writer.WriteEndElement()
 			Next i
 			writer.WriteEndElement()
@@ -565,9 +567,7 @@ Namespace CYDALIA.CustomTasks
 						' CChar keeps only the first character of the element text.
 						rangeItem.FillChar = CChar(reader.ReadElementString("FillChar"))
 						rangeItem.UseMultiplier = XmlConvert.ToBoolean(reader.ReadElementString("UseMultiplier"))
-						' Unlike the XmlConvert fields, the multiplier is written with CStr and
-						' read with CDbl, and both use the current culture.
-						rangeItem.Multiplier = CDbl(reader.ReadElementString("Multiplier"))
+						rangeItem.Multiplier = XmlConvert.ToDouble(reader.ReadElementString("Multiplier"))
 
 						DefinitionParams.RangeItems.Add(rangeItem)
 

@@ -233,9 +233,9 @@ Public Class RangeEditor
         End If
         _OutputRangeItem.StartValue = tmpDouble
         ' The text box value is also pushed into the date and time pickers, so switching picture
-        ' types shows the same value. CInt rounds half to even, so 2.5 becomes day 2 and 3.5
+        ' types shows the same value. The day is rounded half to even, so 2.5 becomes day 2 and 3.5
         ' becomes day 4.
-        dateStartValue.Value = UtilityMethods.SASDateToDotNetDateTime(CInt(tmpDouble))
+        dateStartValue.Value = UtilityMethods.SASDateToDotNetDateTime(tmpDouble)
         ' The time picker shows only the time-of-day part of the same DateTime the date picker
         ' holds.
         timeStartValue.Value = dateStartValue.Value
@@ -303,7 +303,7 @@ Public Class RangeEditor
             Throw New Exception("Somehow, we got to the Validated event handler for txtEndValue with an invalid double string. This would be one of those internal errors!")
         End If
         _OutputRangeItem.EndValue = tmpDouble
-        dateEndValue.Value = UtilityMethods.SASDateToDotNetDateTime(CInt(tmpDouble))
+        dateEndValue.Value = UtilityMethods.SASDateToDotNetDateTime(tmpDouble)
         timeEndValue.Value = dateEndValue.Value
         If tmpDouble = _RangeLimits.EndValue Then
             If Not _RangeLimits.IncludeEndValue Then
@@ -385,7 +385,7 @@ Public Class RangeEditor
         End Select
         ' The stored SAS value is written back to the text box, so the text box and the pickers
         ' hold the same number.
-        txtStartValue.Text = _OutputRangeItem.StartValue.ToString
+        txtStartValue.Text = _OutputRangeItem.StartValue.ToString(NumberFormatInfo.InvariantInfo)
         ' Same lock rule as for typed numbers: a start equal to an excluded limit start cannot be
         ' included.
         If _OutputRangeItem.StartValue = _RangeLimits.StartValue Then
@@ -448,7 +448,7 @@ Public Class RangeEditor
                 Throw New Exception("Somehow we managed to get into the timeStartValue_Validated " & _
                     "event with a non-time picture type.")
         End Select
-        txtStartValue.Text = _OutputRangeItem.StartValue.ToString
+        txtStartValue.Text = _OutputRangeItem.StartValue.ToString(NumberFormatInfo.InvariantInfo)
         If _OutputRangeItem.StartValue = _RangeLimits.StartValue Then
             If Not _RangeLimits.IncludeStartValue Then
                 If _OutputRangeItem.IncludeStartValue Then chkIncludeStartValue.Checked = False
@@ -509,7 +509,7 @@ Public Class RangeEditor
                 Throw New Exception("Somehow we managed to get into the dateEndValue_Validated " & _
                     "event with a non-date picture type.")
         End Select
-        txtEndValue.Text = _OutputRangeItem.EndValue.ToString
+        txtEndValue.Text = _OutputRangeItem.EndValue.ToString(NumberFormatInfo.InvariantInfo)
         If _OutputRangeItem.EndValue = _RangeLimits.EndValue Then
             If Not _RangeLimits.IncludeEndValue Then
                 If _OutputRangeItem.IncludeEndValue Then chkIncludeEndValue.Checked = False
@@ -570,7 +570,7 @@ Public Class RangeEditor
                 Throw New Exception("Somehow we managed to get into the timeEndValue_Validated " & _
                     "event with a non-date picture type.")
         End Select
-        txtEndValue.Text = _OutputRangeItem.EndValue.ToString
+        txtEndValue.Text = _OutputRangeItem.EndValue.ToString(NumberFormatInfo.InvariantInfo)
         If _OutputRangeItem.EndValue = _RangeLimits.EndValue Then
             If Not _RangeLimits.IncludeEndValue Then
                 If _OutputRangeItem.IncludeEndValue Then chkIncludeEndValue.Checked = False
@@ -683,6 +683,7 @@ Public Class RangeEditor
                 Case 0  'numeric
                     txtStartValue.Focus()
                 Case 1  'date
+                    dateStartValue.Focus()
                 Case 2  'time
                     timeStartValue.Focus()
                 Case 3  'datetime
@@ -738,7 +739,7 @@ Public Class RangeEditor
         Else
             optUseStartValue.Select()
         End If
-        txtStartValue.Text = _OutputRangeItem.StartValue.ToString
+        txtStartValue.Text = _OutputRangeItem.StartValue.ToString(NumberFormatInfo.InvariantInfo)
         ' A date picture's value counts days; the others count seconds, which the datetime
         ' conversion takes. The time picker shows the time part of the same DateTime.
         dateStartValue.Value = If(_PictureType = 1, UtilityMethods.SASDateToDotNetDateTime(CInt(_OutputRangeItem.StartValue)), UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.StartValue))
@@ -750,7 +751,7 @@ Public Class RangeEditor
         Else
             optUseEndValue.Select()
         End If
-        txtEndValue.Text = _OutputRangeItem.EndValue.ToString
+        txtEndValue.Text = _OutputRangeItem.EndValue.ToString(NumberFormatInfo.InvariantInfo)
         dateEndValue.Value = If(_PictureType = 1, UtilityMethods.SASDateToDotNetDateTime(CInt(_OutputRangeItem.EndValue)), UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.EndValue))
         timeEndValue.Value = dateEndValue.Value
         chkIncludeEndValue.Checked = _OutputRangeItem.IncludeEndValue
@@ -767,7 +768,7 @@ Public Class RangeEditor
         txtFillChar.Text = _OutputRangeItem.FillChar.ToString.Trim
 
         chkUseMultiplier.Checked = _OutputRangeItem.UseMultiplier
-        txtMultiplier.Text = _OutputRangeItem.Multiplier.ToString
+        txtMultiplier.Text = _OutputRangeItem.Multiplier.ToString(NumberFormatInfo.InvariantInfo)
     End Sub
 #End Region
 

@@ -228,7 +228,7 @@ Partial Public Class TestRanges
         If lvwTestValues.SelectedIndices.Count <> 0 Then
             Select Case _pictureType
                 Case 0
-                    txtTestValue.Text = lvwTestValues.SelectedItems(0).Text
+                    txtTestValue.Text = CType(lvwTestValues.SelectedItems(0).Tag, Double).ToString(System.Globalization.NumberFormatInfo.InvariantInfo)
                 Case 1
                     dateTestValue.Value = UtilityMethods.SASDateToDotNetDateTime(CInt(CType(lvwTestValues.SelectedItems(0).Tag, Double)))
                 Case 2

@@ -42,9 +42,9 @@ Namespace CYDALIA.CustomTasks
             Return If(asConstant, "'" & text & "'dt", text)
         End Function
 
-        ''' <summary>The date, kept within the dates a date picker accepts.</summary>
-        Public Shared Function SASDateToDotNetDateTime(ByVal sasDate As Integer) As Date
-            Return SASDateTimeToDotNetDateTime(sasDate * 86400.0)
+        ''' <summary>The date, rounded to whole days (half to even), kept within the dates a date picker accepts.</summary>
+        Public Shared Function SASDateToDotNetDateTime(ByVal sasDate As Double) As Date
+            Return SASDateTimeToDotNetDateTime(Math.Round(sasDate) * 86400.0)
         End Function
 
         ''' <summary>A date whose time of day is the SAS time (for a time picker).</summary>
