@@ -251,7 +251,8 @@ Public Class ClassicHat
         dialog.HatSize = Me.HatSize
 
         'Show the dialog
-        Dim result As DialogResult = dialog.ShowDialog()
+        Dim result As DialogResult = dialog.ShowDialog(Owner)
+        dialog.Dispose()
 
         ' The form updates its own HatSize as the user types; it is copied back only on OK, so
         ' Cancel leaves the task's value untouched.

@@ -122,7 +122,7 @@ Public Class CompareForm
         varParams.Name = colInfo.Name
         varParams.Label = colInfo.Label
         varParams.Format = colInfo.Format
-        varParams.Informat = colInfo.Format
+        varParams.Informat = colInfo.Informat
         varParams.MaxLength = colInfo.Length
 
         ' Any group other than Character is listed as numeric.

@@ -129,6 +129,7 @@ namespace SAS.Shared.AddIns
         string Name { get; }
         string Label { get; }
         string Format { get; }
+        string Informat { get; }
         int Length { get; }
         VariableGroup Group { get; }
     }

@@ -38,6 +38,8 @@ namespace HostStandIn
         public string Name { get; set; }
         public string Label { get { return Name; } }
         public string Format { get { return Group == VariableGroup.Numeric ? "BEST12." : "$" + Length + "."; } }
+        /// <summary>The stand-in's tables are read with the format they are shown in.</summary>
+        public string Informat { get { return Format; } }
         public int Length { get; set; }
         public VariableGroup Group { get; set; }
     }

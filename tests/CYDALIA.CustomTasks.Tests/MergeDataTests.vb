@@ -32,6 +32,18 @@ Public Class MergeDataTests
         restored.XmlState = File.ReadAllText(state)
         Assert.Equal(MergeDataTask.eMergeType.MasterAndTransaction, restored.MergeType)
         Assert.Equal("MASTERED", restored.sOutputMemberName)
+        ' Reopened on the same two tables, the whole common variable list is offered again.
+        Dim consumer As HostStandIn.Consumer = NewConsumer("Local:MYLIB.CUSTOMERS")
+        consumer.AddInputData(New HostStandIn.TaskData(HostStandIn.Consumer.DefaultDataRoot, "Local", "MYLIB", "ORDERS"))
+        Dim variables As String() = Nothing, chosen As String = Nothing
+        Run(New MergeDataTask(), consumer, state,
+            Sub(form)
+                variables = Items(form, "CommonMergeVariableComboBox")
+                chosen = Find(form, "CommonMergeVariableComboBox").Text
+                Press(form, "btnCancel")
+            End Sub)
+        Assert.Equal({"ID", "City"}, variables)
+        Assert.Equal("ID", chosen)
     End Sub
 
     <Fact>

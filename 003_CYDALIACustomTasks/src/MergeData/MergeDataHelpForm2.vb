@@ -16,6 +16,7 @@ Public Class MergeDataHelpForm2
         ' embedded there under this exact name.
         fs = System.Reflection.Assembly.GetCallingAssembly.GetManifestResourceStream("CYDALIA.CustomTasks.MergeDataHelp.rtf")
         HelpRichTextBox.LoadFile(fs, RichTextBoxStreamType.RichText)
+        fs.Close()
 
 
     End Sub

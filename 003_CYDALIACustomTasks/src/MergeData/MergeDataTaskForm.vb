@@ -58,7 +58,7 @@ Public Class MergeDataTaskForm
 				Const serverMode As ServerAccessMode = ServerAccessMode.ConnectedServerOnly
 				' Server and library are seeded from the last input dataset only when the list
 				' already has entries.
-				If Not consumer.InputData Is Nothing And consumer.InputData.Length > 0 And _
+				If Not consumer.InputData Is Nothing AndAlso consumer.InputData.Length > 0 And _
 					DataToMergeListBox.Items.Count > 0 Then
 					Dim inputData As ISASTaskData = consumer.InputData(consumer.InputData.Length - 1)
 					If Not inputData Is Nothing Then
@@ -259,6 +259,7 @@ Public Class MergeDataTaskForm
 						itdc = itd.Accessor.ColumnInfoByIndex(nCol)
 						alVariableList.Add(itdc.Name)
 					Next
+					itd.Accessor.Close()
 
 				Else
 					Dim alTemp As New ArrayList
@@ -270,6 +271,7 @@ Public Class MergeDataTaskForm
 							alTemp.Add(itdc.Name)
 						End If
 					Next
+					itd.Accessor.Close()
 					' Once the intersection is empty it can only stay empty, so the remaining
 					' datasets are not opened.
 					If alTemp.Count = 0 Then
@@ -372,8 +374,8 @@ Public Class MergeDataTaskForm
 		'Frame a list of dialog initialization procedures
 		PopulateMergeListBox()
 
-		' The saved merge variable is restored as the only item without rechecking it against the
-		' datasets. The full list is rebuilt only when datasets are added or removed.
+		' The common variables of the listed datasets are offered again, with the saved merge
+		' variable selected.
 		AttemptCommonIDAssignment()
 
 		If LoadServers(taskModel.sOutputServer) Then
@@ -418,12 +420,15 @@ Public Class MergeDataTaskForm
 	'Returns: Void
 	'###################################################################################################
 	Private Sub AttemptCommonIDAssignment()
-		If Not taskModel.sID = String.Empty Then
+		Dim savedID As String = taskModel.sID
+		UpdateCommonMergeVariableComboBox()
+		If Not savedID = String.Empty Then
 			Try
-				CommonMergeVariableComboBox.Items.Add(taskModel.sID)
+				' A saved variable that is not common to the datasets is still listed.
+				If Not CommonMergeVariableComboBox.Items.Contains(savedID) Then CommonMergeVariableComboBox.Items.Add(savedID)
 				' Selecting the item raises SelectedIndexChanged, which writes the same sID back
 				' and reruns validation.
-				CommonMergeVariableComboBox.SelectedIndex = 0
+				CommonMergeVariableComboBox.SelectedItem = savedID
 			Catch
 			End Try
 		End If
@@ -623,6 +628,7 @@ Public Class MergeDataTaskForm
 	Private Sub HelpButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
 		Dim dh As New MergeDataHelpForm2()
 		dh.ShowDialog()
+		dh.Dispose()
 	End Sub
 
 	Private Sub OutputServerComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OutputServerComboBox.SelectedIndexChanged

@@ -343,7 +343,9 @@ Public Class Compare : Implements ISASTaskAddIn, ISASTaskDescription, ISASTask
         dlg.Consumer = _consumer
         dlg.TaskModel = Me
         ' you can use ShowDialog(wrapped parent window) if you want to use a parent window
-        If (dlg.ShowDialog(Owner) = System.Windows.Forms.DialogResult.OK) Then
+        Dim result As System.Windows.Forms.DialogResult = dlg.ShowDialog(Owner)
+        dlg.Dispose()
+        If (result = System.Windows.Forms.DialogResult.OK) Then
             Return SAS.Shared.AddIns.ShowResult.OK
         End If
         Return SAS.Shared.AddIns.ShowResult.Cancel
