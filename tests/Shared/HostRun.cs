@@ -36,7 +36,9 @@ public static class HostRun
             Console.SetOut(stdout);
             Console.SetError(stderr);
         }
-        return output.ToString().Replace("\r\n", "\n");
+        // Mono's X11 back end may warn once, at a moment of its own, that it could not set the X
+        // locale modifiers; that line is not the host's.
+        return output.ToString().Replace("\r\n", "\n").Replace("Could not set X locale modifiers\n", "");
     }
 
     /// <summary>
