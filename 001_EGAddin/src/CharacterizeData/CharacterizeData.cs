@@ -360,9 +360,8 @@ namespace EGAddin.CharacterizeData
             TaskForm.AllMembers = bAllMembers;
             TaskForm.Catobs = catobs;
 
-            // The Owner window is not passed to ShowDialog, so the dialog is parented to whatever
-            // window is active at the time.
-            if (TaskForm.ShowDialog() == DialogResult.OK)
+            // The dialog is owned by the host's window and disposed once its settings are read.
+            if (TaskForm.ShowDialog(Owner) == DialogResult.OK)
 			{
 				library = TaskForm.Library;
                 bCharts = TaskForm.IncludeCharts;
@@ -373,10 +372,12 @@ namespace EGAddin.CharacterizeData
                 if (!bAllMembers)
                     dataset = TaskForm.DataSet;
 
+                TaskForm.Dispose();
                 return ShowResult.OK;
 			}
 			else
 			{
+				TaskForm.Dispose();
 				return ShowResult.Cancel;	// Dialog was cancelled.
 			}
             

@@ -131,7 +131,9 @@ Public Class MergeDataTask
         dialog.taskModel = Me
 
         ' Any result other than OK, including closing the window, counts as cancel.
-        If dialog.ShowDialog() = Windows.Forms.DialogResult.OK Then
+        Dim result As Windows.Forms.DialogResult = dialog.ShowDialog(Owner)
+        dialog.Dispose()
+        If result = Windows.Forms.DialogResult.OK Then
             Return ShowResult.strOK
         End If
         Return ShowResult.strCancel
