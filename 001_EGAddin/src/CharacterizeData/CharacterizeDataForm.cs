@@ -422,34 +422,34 @@ namespace EGAddin.CharacterizeData
         private void PopulateDatasetList(string libname)
         {
             // Get the current SAS object from the consumer.
-			string currAssignedServer = "";
-			IWorkspace assignedWorkspace = null;
+			string selectedServer = "";
+			IWorkspace selectedWorkspace = null;
 			
 			// Get the selected servername and its workspace.
 			try
 			{
-				currAssignedServer = cmbServers.SelectedItem.ToString();
-				assignedWorkspace = consumer.Workspace(currAssignedServer) as IWorkspace;
+				selectedServer = cmbServers.SelectedItem.ToString();
+				selectedWorkspace = consumer.Workspace(selectedServer) as IWorkspace;
 			}
 			catch (Exception e)
 			{
 				throw (new Exception("ISASTaskConsumer.Workspace is not usable!", e));
 			}
 
-			if (currAssignedServer.Length > 0 && assignedWorkspace != null)
+			if (selectedServer.Length > 0 && selectedWorkspace != null)
             {
                 ADODB.Recordset rs = new ADODB.RecordsetClass();
-                ADODB.Connection dsn = new ADODB.ConnectionClass();
+                ADODB.Connection connection = new ADODB.ConnectionClass();
                 try
                 {
                     string iomprov = "sas.iomprovider.1";
-                    dsn.Open("Provider=" + iomprov + "; SAS Workspace ID=" + 
-                        assignedWorkspace.UniqueIdentifier, "","",0);
+                    connection.Open("Provider=" + iomprov + "; SAS Workspace ID=" + 
+                        selectedWorkspace.UniqueIdentifier, "","",0);
                     // Single quotes are doubled so a library name containing a quote stays inside
                     // the SQL string literal; a null name becomes an empty string.
                     string sql = "select memname, memtype from sashelp.vmember where libname='" + 
                         (libname ?? "").Replace("'", "''") + "' and memtype in ('DATA', 'VIEW')";
-                    rs.Open(sql, dsn, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1);
+                    rs.Open(sql, connection, CursorTypeEnum.adOpenForwardOnly, LockTypeEnum.adLockReadOnly, 1);
 
                     OleDbDataAdapter da = new OleDbDataAdapter();
                     DataSet ds = new DataSet();
@@ -468,8 +468,8 @@ namespace EGAddin.CharacterizeData
                 {
                     // Closing in finally releases the connection when filling fails; a connection
                     // that never opened cannot be closed.
-                    if (dsn.State == (int)ObjectStateEnum.adStateOpen)
-                        dsn.Close();
+                    if (connection.State == (int)ObjectStateEnum.adStateOpen)
+                        connection.Close();
                 }
             }
         }

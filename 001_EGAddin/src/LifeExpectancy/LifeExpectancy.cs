@@ -438,7 +438,7 @@ namespace EGAddin.LifeExpectancy
             xml.WriteElementString("gender", gender.ToString());
             // The pattern is a verbatim string, so it matches the literal characters
             // backslash-r-backslash-n, not real line breaks.
-            string sData = datacards.ToString().Replace(@"\r\n", "_nl_");
+            string sData = datacards.Replace(@"\r\n", "_nl_");
             xml.WriteElementString("cacheddata", sData);
             xml.WriteElementString("report", XmlConvert.ToString(bShowReport));
 
