@@ -189,7 +189,7 @@ namespace SAS.CustomTasks.AreaBar
 			xmlWriter.WriteElementString("ShowSubgroup", System.Xml.XmlConvert.ToString(bShowSubgroup));
 			xmlWriter.WriteElementString("Subgroup", subgroup);
 			rstat = rstat == string.Empty? "SUM" : rstat;
-			xmlWriter.WriteElementString("SpecifySubgroupAs", rstat == string.Empty? "SUM" : rstat);
+			xmlWriter.WriteElementString("SpecifySubgroupAs", rstat);
 			xmlWriter.WriteEndElement();
 			xmlWriter.Close();
 

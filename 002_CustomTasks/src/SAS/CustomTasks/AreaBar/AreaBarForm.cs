@@ -296,7 +296,7 @@ namespace SAS.CustomTasks.AreaBar
 			this.checkBox1.Size = new System.Drawing.Size(128, 24);
 			this.checkBox1.TabIndex = 14;
 			this.checkBox1.Text = "Speci&fy Subgroup";
-			this.checkBox1.CheckedChanged += new System.EventHandler(this.checkBox1_CheckStateChanged);
+			this.checkBox1.CheckedChanged += new System.EventHandler(this.checkBox1_CheckedChanged);
 			// 
 			// label8
 			// 
@@ -672,7 +672,7 @@ namespace SAS.CustomTasks.AreaBar
 			rstat = rbPercentageSubgroup.Checked ? "PERCENT" : "SUM";
 		}
 
-		private void checkBox1_CheckStateChanged(object sender, System.EventArgs e)
+		private void checkBox1_CheckedChanged(object sender, System.EventArgs e)
 		{
 			bShowSubgroup = checkBox1.Checked;
 
@@ -761,16 +761,16 @@ namespace SAS.CustomTasks.AreaBar
 
 			if (cserver.Length > 0 && workspace != null) 
 			{
-				OleDbConnection spinconn = new OleDbConnection ("Provider=sas.iomprovider.1; SAS Workspace ID=" + workspace.UniqueIdentifier);
+				OleDbConnection connection = new OleDbConnection ("Provider=sas.iomprovider.1; SAS Workspace ID=" + workspace.UniqueIdentifier);
 				try 
 				{
-					spinconn.Open ();
+					connection.Open ();
 
 					// Single quotes are doubled so the library name stays inside the quoted SQL
 					// literal.
-					string p1 = libname == null ? null : libname.Replace("'", "''");
-					string s_stmt = "select * from sashelp.vstabvw where libname='" + p1 + "'";
-					OleDbCommand comm = new OleDbCommand(s_stmt, spinconn);
+					string escapedLibname = libname == null ? null : libname.Replace("'", "''");
+					string s_stmt = "select * from sashelp.vstabvw where libname='" + escapedLibname + "'";
+					OleDbCommand comm = new OleDbCommand(s_stmt, connection);
 					OleDbDataReader reader = comm.ExecuteReader(CommandBehavior.SequentialAccess);
 
 					try 
@@ -795,7 +795,7 @@ namespace SAS.CustomTasks.AreaBar
 				} 
 				finally 
 				{
-					spinconn.Close ();
+					connection.Close ();
 				}
 			}
 
@@ -830,14 +830,14 @@ namespace SAS.CustomTasks.AreaBar
 
 			if (cserver.Length > 0 && workspace != null) 
 			{
-				OleDbConnection spinconn = new OleDbConnection ("Provider=sas.iomprovider.1; SAS Workspace ID=" + workspace.UniqueIdentifier);
+				OleDbConnection connection = new OleDbConnection ("Provider=sas.iomprovider.1; SAS Workspace ID=" + workspace.UniqueIdentifier);
 				try 
 				{
-					spinconn.Open ();
+					connection.Open ();
 
 					string dataSetName = library + "." + dataset;
 					string s_stmt = "select * from " + dataSetName;
-					OleDbCommand comm = new OleDbCommand (s_stmt, spinconn);
+					OleDbCommand comm = new OleDbCommand (s_stmt, connection);
 
 					OleDbDataReader reader = comm.ExecuteReader(CommandBehavior.SequentialAccess);
 
@@ -885,7 +885,7 @@ namespace SAS.CustomTasks.AreaBar
 				} 
 				finally 
 				{
-					spinconn.Close();
+					connection.Close();
 				}
 			}
 
