@@ -620,7 +620,7 @@ namespace SAS.CustomTasks.MergeData
 
 							if (d != null)
 							{
-								string NameToCompare = d.Name.ToString();
+								string NameToCompare = d.Name;
 								if (MatchVariableName.Contains(NameToCompare))
 									NewMatchVariableName.Add(NameToCompare);
 							}
@@ -720,7 +720,7 @@ namespace SAS.CustomTasks.MergeData
 				// Saved input data is listed in InputData order, which keeps the list box index
 				// aligned with it.
 				for (int i = 0; i < c.InputData.Length; i++)
-					this.DataToMergeListBox.Items.Add(c.InputData[i].File.ToString());
+					this.DataToMergeListBox.Items.Add(c.InputData[i].File);
 			}
 
 			// The common variables of the listed tables are offered again, and the saved variable
@@ -967,7 +967,7 @@ namespace SAS.CustomTasks.MergeData
 		private void OutputMemberTextBox_TextChanged(object sender, System.EventArgs e)
 		{
 			// The member name is stored trimmed on every keystroke.
-			this.taskModel.sOutputMemberName = this.OutputMemberTextBox.Text.ToString().Trim();
+			this.taskModel.sOutputMemberName = this.OutputMemberTextBox.Text.Trim();
 		}
 
 		private void DataToMergeListBox_SelectedValueChanged(object sender, System.EventArgs e)

@@ -386,11 +386,9 @@ namespace SAS.CustomTasks.PairedBar
  
 				// The resource name must match the embedded script's manifest name, or no script
 				// can be read.
-				string s2 = Global.ReadFileFromAssembly(@"SAS.CustomTasks.PairedBar.PairedBar.sas");  
+				string sScript = Global.ReadFileFromAssembly(@"SAS.CustomTasks.PairedBar.PairedBar.sas");  
  
-				string sAll = sMACVARS + s2; 
- 
-				return sAll; 
+				return sMACVARS + sScript; 
 			} 
 		} 
  
@@ -461,8 +459,8 @@ namespace SAS.CustomTasks.PairedBar
 			tw.WriteElementString("Group2ColorR", this.clrGroup2.R.ToString() ); 
 			tw.WriteElementString("Group2ColorG", this.clrGroup2.G.ToString() ); 
 			tw.WriteElementString("Group2ColorB", this.clrGroup2.B.ToString() ); 
-			tw.WriteElementString("Group1SASColor", this.sClr1.ToString() ); 
-			tw.WriteElementString("Group2SASColor", this.sClr2.ToString() ); 
+			tw.WriteElementString("Group1SASColor", this.sClr1); 
+			tw.WriteElementString("Group2SASColor", this.sClr2); 
 			tw.WriteElementString("MaxRefLine", this.i64RefMax.ToString() ); 
 			tw.WriteElementString("RefIntervals", this.iIntervals.ToString() ); 
 			tw.WriteElementString("Title", this.sTitle); 
