@@ -25,7 +25,7 @@ Public Class MergeDataTask
     Private sProductsReq As String = "BASE"
     Private sProductsOpt As String = ""
     '----------Begin Microsoft Windows (Visual Basic .NET) metadata---------
-    Private sTaskName As Object = "Merge Data (VB.NET)"
+    Private sTaskName As String = "Merge Data (VB.NET)"
     Private sCategory As String = "SAS Custom Task"
     Private sTaskDescription As String = "Merge Data (VB.NET)"
     Private sFriendlyName As String = "Merge Data (VB.NET)"
@@ -333,7 +333,7 @@ Public Class MergeDataTask
     ' name as Label, FriendlyName.
     Public ReadOnly Property TaskName() As String Implements SAS.Shared.AddIns.ISASTaskDescription.TaskName
         Get
-            Return CStr(sTaskName)
+            Return sTaskName
         End Get
     End Property
 

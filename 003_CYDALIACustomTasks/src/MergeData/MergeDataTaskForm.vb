@@ -643,12 +643,12 @@ Public Class MergeDataTaskForm
 
 		'#Debug.OutputTypeControlEvents.Delete#
 
-		Dim temp As String = OutputLibraryComboBox.SelectedItem.ToString.Trim()
+		Dim libraryName As String = OutputLibraryComboBox.SelectedItem.ToString.Trim()
 		' An empty library name is stored as WORK.
-		If temp = String.Empty Then
+		If libraryName = String.Empty Then
 			taskModel.sOutputLibrary = "WORK"
 		Else
-			taskModel.sOutputLibrary = temp
+			taskModel.sOutputLibrary = libraryName
 		End If
 
 	End Sub

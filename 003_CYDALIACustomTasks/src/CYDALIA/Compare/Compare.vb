@@ -68,15 +68,13 @@ Public Class Compare : Implements ISASTaskAddIn, ISASTaskDescription, ISASTask
     '*------------------------------------------------------------------------------------------*/
     ReadOnly Property AddInDescription() As String Implements SAS.Shared.AddIns.ISASTaskDescription.AddInDescription
         Get
-            Dim returnValue As String = "Compare two columns in a single data set."
-            Return returnValue
+            Return "Compare two columns in a single data set."
         End Get
     End Property
 
     ReadOnly Property AddInName() As String Implements SAS.Shared.AddIns.ISASTaskDescription.AddInName
         Get
-            Dim returnValue As String = "Compare Columns"
-            Return returnValue
+            Return "Compare Columns"
         End Get
     End Property
     '*------------------------------------------------------------------------------------------*/
@@ -89,8 +87,7 @@ Public Class Compare : Implements ISASTaskAddIn, ISASTaskDescription, ISASTask
         ' SasCode reads the active data set from this consumer and Show passes it to the form, so
         ' Connect must run before either.
         _consumer = inConsumer
-        Dim returnValue As Boolean = True
-        Return returnValue
+        Return True
     End Function
 
     Sub Disconnect() Implements SAS.Shared.AddIns.ISASTaskAddIn.Disconnect
@@ -108,14 +105,12 @@ Public Class Compare : Implements ISASTaskAddIn, ISASTaskDescription, ISASTask
     Function Languages(ByRef Items() As String) As Integer Implements SAS.Shared.AddIns.ISASTaskAddIn.Languages
         Items = New String(0) {}
         Items(0) = "en-US"
-        Dim returnValue As Integer = 1
-        Return returnValue
+        Return 1
     End Function
 
     ReadOnly Property VisibleInManager() As Boolean Implements SAS.Shared.AddIns.ISASTaskAddIn.VisibleInManager
         Get
-            Dim returnValue As Boolean = True
-            Return returnValue
+            Return True
         End Get
     End Property
     '*------------------------------------------------------------------------------------------*/
@@ -126,147 +121,126 @@ Public Class Compare : Implements ISASTaskAddIn, ISASTaskDescription, ISASTask
     '*----------------------------------------------------------------------------------------  */
     ReadOnly Property Clsid() As String Implements SAS.Shared.AddIns.ISASTask.Clsid
         Get
-            Dim returnValue As String = "4e9d4e6c-308b-43e8-af65-1cd7a14198c6"
-            Return returnValue
+            Return "4e9d4e6c-308b-43e8-af65-1cd7a14198c6"
         End Get
     End Property
 
     ReadOnly Property FriendlyName() As String Implements SAS.Shared.AddIns.ISASTask.FriendlyName
         Get
-            Dim returnValue As String = "Compare Columns"
-            Return returnValue
+            Return "Compare Columns"
         End Get
     End Property
 
     ReadOnly Property GeneratesListOutput() As Boolean Implements SAS.Shared.AddIns.ISASTask.GeneratesListOutput
         Get
-            Dim returnValue As Boolean = True
-            Return returnValue
+            Return True
         End Get
     End Property
 
     ReadOnly Property GeneratesSasCode() As Boolean Implements SAS.Shared.AddIns.ISASTask.GeneratesSasCode
         Get
-            Dim returnValue As Boolean = True
-            Return returnValue
+            Return True
         End Get
     End Property
 
     ReadOnly Property IconAssembly() As String Implements SAS.Shared.AddIns.ISASTaskDescription.IconAssembly
         Get
-            Dim returnValue As String = System.Reflection.Assembly.GetExecutingAssembly().Location
-            Return returnValue
+            Return System.Reflection.Assembly.GetExecutingAssembly().Location
         End Get
     End Property
 
     ReadOnly Property IconName() As String Implements SAS.Shared.AddIns.ISASTaskDescription.IconName
         Get
-            Dim returnValue As String = "CYDALIA.CustomTasks.compare.ico"
-            Return returnValue
+            Return "CYDALIA.CustomTasks.compare.ico"
         End Get
     End Property
 
     ReadOnly Property MajorVersion() As Integer Implements SAS.Shared.AddIns.ISASTask.MajorVersion
         Get
-            Dim returnValue As Integer = 1
-            Return returnValue
+            Return 1
         End Get
     End Property
 
     ReadOnly Property MinorVersion() As Integer Implements SAS.Shared.AddIns.ISASTask.MinorVersion
         Get
-            Dim returnValue As Integer = 0
-            Return returnValue
+            Return 0
         End Get
     End Property
 
     ReadOnly Property NumericColsRequired() As Integer Implements SAS.Shared.AddIns.ISASTaskDescription.NumericColsRequired
         Get
-            Dim returnValue As Integer = 0
-            Return returnValue
+            Return 0
         End Get
     End Property
 
     ReadOnly Property ProcsUsed() As String Implements SAS.Shared.AddIns.ISASTask.ProcsUsed
         Get
-            Dim returnValue As String = "COMPARE"
-            Return returnValue
+            Return "COMPARE"
         End Get
     End Property
 
     ReadOnly Property ProductsOptional() As String Implements SAS.Shared.AddIns.ISASTask.ProductsOptional
         Get
-            Dim returnValue As String = ""
-            Return returnValue
+            Return ""
         End Get
     End Property
 
     ReadOnly Property ProductsRequired() As String Implements SAS.Shared.AddIns.ISASTask.ProductsRequired
         Get
-            Dim returnValue As String = "BASE"
-            Return returnValue
+            Return "BASE"
         End Get
     End Property
 
     ReadOnly Property RequiresData() As Boolean Implements SAS.Shared.AddIns.ISASTask.RequiresData
         Get
-            Dim returnValue As Boolean = True
-            Return returnValue
+            Return True
         End Get
     End Property
 
     ReadOnly Property StandardCategory() As Boolean Implements SAS.Shared.AddIns.ISASTask.StandardCategory
         Get
-            Dim returnValue As Boolean = False
-            Return returnValue
+            Return False
         End Get
     End Property
 
     ReadOnly Property TaskCategory() As String Implements SAS.Shared.AddIns.ISASTask.TaskCategory
         Get
-            Dim returnValue As String = [Global].Category
-            Return returnValue
+            Return [Global].Category
         End Get
     End Property
 
     ReadOnly Property TaskDescription() As String Implements SAS.Shared.AddIns.ISASTask.TaskDescription
         Get
-            Dim returnValue As String = "Compares two columns in a single data set"
-            Return returnValue
+            Return "Compares two columns in a single data set"
         End Get
     End Property
 
     ReadOnly Property TaskName() As String Implements SAS.Shared.AddIns.ISASTask.TaskName
         Get
-            Dim returnValue As String = "Compare Columns"
-            Return returnValue
+            Return "Compare Columns"
         End Get
     End Property
 
     ReadOnly Property TaskType() As SAS.Shared.AddIns.ShowType Implements SAS.Shared.AddIns.ISASTask.TaskType
         Get
-            Dim returnValue As SAS.Shared.AddIns.ShowType = SAS.Shared.AddIns.ShowType.Modal
-            Return returnValue
+            Return SAS.Shared.AddIns.ShowType.Modal
         End Get
     End Property
 
     ReadOnly Property Validation() As String Implements SAS.Shared.AddIns.ISASTask.Validation
         Get
-            Dim returnValue As String = "SAS-supplied example"
-            Return returnValue
+            Return "SAS-supplied example"
         End Get
     End Property
 
     ReadOnly Property WhatIsDescription() As String Implements SAS.Shared.AddIns.ISASTask.WhatIsDescription
         Get
-            Dim returnValue As String = "Compare two columns in a single data set"
-            Return returnValue
+            Return "Compare two columns in a single data set"
         End Get
     End Property
 
     Function Initialize() As Boolean Implements SAS.Shared.AddIns.ISASTask.Initialize
-        Dim returnValue As Boolean = True
-        Return returnValue
+        Return True
     End Function
 
     ''' <summary>
@@ -274,8 +248,7 @@ Public Class Compare : Implements ISASTaskAddIn, ISASTaskDescription, ISASTask
     ''' </summary>
     Property Label() As String Implements SAS.Shared.AddIns.ISASTask.Label
         Get
-            Dim returnValue As String = "Compare Columns"
-            Return returnValue
+            Return "Compare Columns"
         End Get
         Set(ByVal Value As String)
         End Set
@@ -287,22 +260,19 @@ Public Class Compare : Implements ISASTaskAddIn, ISASTaskDescription, ISASTask
     ''' </summary>
     ReadOnly Property OutputDataCount() As Integer Implements SAS.Shared.AddIns.ISASTask.OutputDataCount
         Get
-            Dim returnValue As Integer = 0
-            Return returnValue
+            Return 0
         End Get
     End Property
 
     Function OutputDataInfo(ByVal Index As Integer, ByRef Source As String, ByRef Label As String) As SAS.Shared.AddIns.OutputData Implements SAS.Shared.AddIns.ISASTask.OutputDataInfo
         Source = Nothing
         Label = Nothing
-        Dim returnValue As SAS.Shared.AddIns.OutputData = SAS.Shared.AddIns.OutputData.None
-        Return returnValue
+        Return SAS.Shared.AddIns.OutputData.None
     End Function
 
     ReadOnly Property RunLog() As String Implements SAS.Shared.AddIns.ISASTask.RunLog
         Get
-            Dim returnValue As String = Nothing
-            Return returnValue
+            Return Nothing
         End Get
     End Property
 
@@ -369,8 +339,7 @@ Public Class Compare : Implements ISASTaskAddIn, ISASTaskDescription, ISASTask
             writer.WriteElementString("BriefSummary", XmlConvert.ToString(_briefSummary))
             writer.WriteEndElement()
             writer.Close()
-            Dim returnValue As String = sw.ToString
-            Return returnValue
+            Return sw.ToString
         End Get
         Set(ByVal Value As String)
             ' A Nothing or empty state leaves the current settings unchanged.
