@@ -7,7 +7,7 @@ Public Class DefinitionPanel
 
 
     Private _Consumer As SAS.Shared.AddIns.ISASTaskConsumer = Nothing
-    Private _PictureType As Integer = 0
+    Private _PictureType As Integer = PictureTypes.Numeric
     Private _ServerName As String = "Local"
     Private _DefaultWidth As Integer = 12
 
@@ -627,14 +627,14 @@ Public Class DefinitionPanel
             listViewItem.SubItems(0).Text = "Low"
             listViewItem.SubItems(0).Font = New Font(lvwRanges.Font, FontStyle.Italic)
         Else
-            ' 1 renders as a date, 2 as a time, 3 as a datetime, and anything else as a plain
-            ' number. Date values go through CInt, so any fraction is rounded.
+            ' A date, time or datetime picture shows the value in that form, and anything else as a
+            ' plain number. Date values go through CInt, so any fraction is rounded.
             Select Case _PictureType
-                Case 1
+                Case PictureTypes.SASDate
                     listViewItem.SubItems(0).Text = UtilityMethods.SASDateToString(CInt(rangeItem.StartValue), False)
-                Case 2
+                Case PictureTypes.SASTime
                     listViewItem.SubItems(0).Text = UtilityMethods.SASTimeToString(rangeItem.StartValue, False)
-                Case 3
+                Case PictureTypes.SASDateTime
                     listViewItem.SubItems(0).Text = UtilityMethods.SASDateTimeToString(rangeItem.StartValue, False)
                 Case Else
                     listViewItem.SubItems(0).Text = rangeItem.StartValue.ToString()
@@ -657,11 +657,11 @@ Public Class DefinitionPanel
             listViewItem.SubItems(2).Font = New Font(lvwRanges.Font, FontStyle.Italic)
         Else
             Select Case _PictureType
-                Case 1
+                Case PictureTypes.SASDate
                     listViewItem.SubItems(2).Text = UtilityMethods.SASDateToString(CInt(rangeItem.EndValue), False)
-                Case 2
+                Case PictureTypes.SASTime
                     listViewItem.SubItems(2).Text = UtilityMethods.SASTimeToString(rangeItem.EndValue, False)
-                Case 3
+                Case PictureTypes.SASDateTime
                     listViewItem.SubItems(2).Text = UtilityMethods.SASDateTimeToString(rangeItem.EndValue, False)
                 Case Else
                     listViewItem.SubItems(2).Text = rangeItem.EndValue.ToString()

@@ -60,43 +60,43 @@ Public Class RangeEditor
             ' layout.
             If _PictureType <> Value Then
                 _PictureType = Value
-                mitmLeadingSpace.Enabled = (Value = 0)
-                mitmLeadingZero.Enabled = (Value = 0)
-                mitmAbbrvWkDayName.Enabled = ((Value = 1) Or (Value = 3))
-                mitmFullWkDayName.Enabled = ((Value = 1) Or (Value = 3))
-                mitmAbbrevMonthName.Enabled = ((Value = 1) Or (Value = 3))
-                mitmFullMonthName.Enabled = ((Value = 1) Or (Value = 3))
-                mitmYearWOCentury.Enabled = ((Value = 1) Or (Value = 3))
-                mitmYearWCentury.Enabled = ((Value = 1) Or (Value = 3))
-                mitmMonth.Enabled = ((Value = 1) Or (Value = 3))
-                mitmDayOfMonth.Enabled = ((Value = 1) Or (Value = 3))
-                mitmDayOfYear.Enabled = ((Value = 1) Or (Value = 3))
-                mitmWeekday.Enabled = ((Value = 1) Or (Value = 3))
-                mitmWeekNumber.Enabled = ((Value = 1) Or (Value = 3))
-                mitmHour24.Enabled = ((Value = 2) Or (Value = 3))
-                mitmHour12.Enabled = ((Value = 2) Or (Value = 3))
-                mitmMinute.Enabled = ((Value = 2) Or (Value = 3))
-                mitmSecond.Enabled = ((Value = 2) Or (Value = 3))
-                mitmAMPM.Enabled = ((Value = 2) Or (Value = 3))
+                mitmLeadingSpace.Enabled = (Value = PictureTypes.Numeric)
+                mitmLeadingZero.Enabled = (Value = PictureTypes.Numeric)
+                mitmAbbrvWkDayName.Enabled = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                mitmFullWkDayName.Enabled = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                mitmAbbrevMonthName.Enabled = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                mitmFullMonthName.Enabled = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                mitmYearWOCentury.Enabled = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                mitmYearWCentury.Enabled = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                mitmMonth.Enabled = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                mitmDayOfMonth.Enabled = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                mitmDayOfYear.Enabled = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                mitmWeekday.Enabled = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                mitmWeekNumber.Enabled = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                mitmHour24.Enabled = ((Value = PictureTypes.SASTime) Or (Value = PictureTypes.SASDateTime))
+                mitmHour12.Enabled = ((Value = PictureTypes.SASTime) Or (Value = PictureTypes.SASDateTime))
+                mitmMinute.Enabled = ((Value = PictureTypes.SASTime) Or (Value = PictureTypes.SASDateTime))
+                mitmSecond.Enabled = ((Value = PictureTypes.SASTime) Or (Value = PictureTypes.SASDateTime))
+                mitmAMPM.Enabled = ((Value = PictureTypes.SASTime) Or (Value = PictureTypes.SASDateTime))
                 mitmPercent.Enabled = True
-                txtStartValue.Visible = (Value = 0)
-                dateStartValue.Visible = ((Value = 1) Or (Value = 3))
-                timeStartValue.Visible = ((Value = 2) Or (Value = 3))
-                txtEndValue.Visible = (Value = 0)
-                dateEndValue.Visible = ((Value = 1) Or (Value = 3))
-                timeEndValue.Visible = ((Value = 2) Or (Value = 3))
-                chkUseMultiplier.Enabled = (Value = 0)
+                txtStartValue.Visible = (Value = PictureTypes.Numeric)
+                dateStartValue.Visible = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                timeStartValue.Visible = ((Value = PictureTypes.SASTime) Or (Value = PictureTypes.SASDateTime))
+                txtEndValue.Visible = (Value = PictureTypes.Numeric)
+                dateEndValue.Visible = ((Value = PictureTypes.SASDate) Or (Value = PictureTypes.SASDateTime))
+                timeEndValue.Visible = ((Value = PictureTypes.SASTime) Or (Value = PictureTypes.SASDateTime))
+                chkUseMultiplier.Enabled = (Value = PictureTypes.Numeric)
                 ' The multiplier box is enabled only for numeric ranges, and only while its
                 ' checkbox is ticked.
-                txtMultiplier.Enabled = ((Value = 0) And chkUseMultiplier.Checked)
+                txtMultiplier.Enabled = ((Value = PictureTypes.Numeric) And chkUseMultiplier.Checked)
                 Select Case Value
-                    Case 1  'date
+                    Case PictureTypes.SASDate
                         dateStartValue.Location = txtStartValue.Location
                         dateEndValue.Location = txtEndValue.Location
-                    Case 2  'time
+                    Case PictureTypes.SASTime
                         timeStartValue.Location = txtStartValue.Location
                         timeEndValue.Location = txtEndValue.Location
-                    Case 3  'datetime
+                    Case PictureTypes.SASDateTime
                         dateStartValue.Location = txtStartValue.Location
                         dateEndValue.Location = txtEndValue.Location
                         ' For datetime, the time picker sits to the right of the date picker. With
@@ -166,7 +166,7 @@ Public Class RangeEditor
         ' _PictureType is always -1 at this point. Assigning through the property applies the
         ' numeric layout and the menu item states.
         If _PictureType = -1 Then
-            PictureType = 0
+            PictureType = PictureTypes.Numeric
         End If
         ' The designer lays out the form with options visible. Passing the initial False shrinks
         ' the window to the range group.
@@ -332,9 +332,9 @@ Public Class RangeEditor
     Private Sub dateStartValue_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles dateStartValue.Validating
         Dim tmpDouble As Double = Double.NaN
         Select Case _PictureType
-            Case 1  'date
+            Case PictureTypes.SASDate
                 tmpDouble = UtilityMethods.DotNetDateTimeToSASDate(dateStartValue.Value)
-            Case 3  'datetime
+            Case PictureTypes.SASDateTime
                 tmpDouble = UtilityMethods.DotNetDateAndTimeToSASDateTime(dateStartValue.Value, timeStartValue.Value)
             Case Else
                 ' Reached only if this picker validates under a picture type that keeps it hidden.
@@ -348,7 +348,7 @@ Public Class RangeEditor
             Dim strInvalidMsg As String
             If _RangeLimits.High Then
                 Dim strTempValue As String
-                If _PictureType = 1 Then
+                If _PictureType = PictureTypes.SASDate Then
                     strTempValue = UtilityMethods.SASDateToString(CInt(_RangeLimits.StartValue), False)
                 Else
                     strTempValue = UtilityMethods.SASDateTimeToString(_RangeLimits.StartValue, False)
@@ -357,7 +357,7 @@ Public Class RangeEditor
             Else
                 Dim strTempValue1 As String
                 Dim strTempValue2 As String
-                If _PictureType = 1 Then
+                If _PictureType = PictureTypes.SASDate Then
                     strTempValue1 = UtilityMethods.SASDateToString(CInt(_RangeLimits.StartValue), False)
                     strTempValue2 = UtilityMethods.SASDateToString(CInt(_RangeLimits.EndValue), False)
                 Else
@@ -375,9 +375,9 @@ Public Class RangeEditor
     End Sub
     Private Sub dateStartValue_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles dateStartValue.Validated
         Select Case _PictureType
-            Case 1  'date
+            Case PictureTypes.SASDate
                 _OutputRangeItem.StartValue = UtilityMethods.DotNetDateTimeToSASDate(dateStartValue.Value)
-            Case 3  'datetime
+            Case PictureTypes.SASDateTime
                 _OutputRangeItem.StartValue = UtilityMethods.DotNetDateAndTimeToSASDateTime(dateStartValue.Value, timeStartValue.Value)
             Case Else
                 Throw New Exception("Somehow we managed to get into the dateStartValue_Validated " & _
@@ -400,9 +400,9 @@ Public Class RangeEditor
     Private Sub timeStartValue_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles timeStartValue.Validating
         Dim tmpDouble As Double = Double.NaN
         Select Case _PictureType
-            Case 2  'time
+            Case PictureTypes.SASTime
                 tmpDouble = UtilityMethods.DotNetDateTimeToSASTime(timeStartValue.Value)
-            Case 3  'datetime
+            Case PictureTypes.SASDateTime
                 tmpDouble = UtilityMethods.DotNetDateAndTimeToSASDateTime(dateStartValue.Value, timeStartValue.Value)
             Case Else
                 Throw New Exception("Somehow we managed to get into the timeStartValue_Validating " & _
@@ -413,7 +413,7 @@ Public Class RangeEditor
             Dim strInvalidMsg As String
             If _RangeLimits.High Then
                 Dim strTempValue As String
-                If _PictureType = 2 Then
+                If _PictureType = PictureTypes.SASTime Then
                     strTempValue = UtilityMethods.SASTimeToString(_RangeLimits.StartValue, False)
                 Else
                     strTempValue = UtilityMethods.SASDateTimeToString(_RangeLimits.StartValue, False)
@@ -422,7 +422,7 @@ Public Class RangeEditor
             Else
                 Dim strTempValue1 As String
                 Dim strTempValue2 As String
-                If _PictureType = 2 Then
+                If _PictureType = PictureTypes.SASTime Then
                     strTempValue1 = UtilityMethods.SASTimeToString(_RangeLimits.StartValue, False)
                     strTempValue2 = UtilityMethods.SASTimeToString(_RangeLimits.EndValue, False)
                 Else
@@ -440,9 +440,9 @@ Public Class RangeEditor
     End Sub
     Private Sub timeStartValue_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles timeStartValue.Validated
         Select Case _PictureType
-            Case 2  'time
+            Case PictureTypes.SASTime
                 _OutputRangeItem.StartValue = UtilityMethods.DotNetDateTimeToSASTime(timeStartValue.Value)
-            Case 3  'datetime
+            Case PictureTypes.SASDateTime
                 _OutputRangeItem.StartValue = UtilityMethods.DotNetDateAndTimeToSASDateTime(dateStartValue.Value, timeStartValue.Value)
             Case Else
                 Throw New Exception("Somehow we managed to get into the timeStartValue_Validated " & _
@@ -461,9 +461,9 @@ Public Class RangeEditor
     Private Sub dateEndValue_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles dateEndValue.Validating
         Dim tmpDouble As Double = Double.NaN
         Select Case _PictureType
-            Case 1  'date
+            Case PictureTypes.SASDate
                 tmpDouble = UtilityMethods.DotNetDateTimeToSASDate(dateEndValue.Value)
-            Case 3  'datetime
+            Case PictureTypes.SASDateTime
                 tmpDouble = UtilityMethods.DotNetDateAndTimeToSASDateTime(dateEndValue.Value, timeEndValue.Value)
             Case Else
                 Throw New Exception("Somehow we managed to get into the dateEndValue_Validating " & _
@@ -474,7 +474,7 @@ Public Class RangeEditor
             Dim strInvalidMsg As String
             If _RangeLimits.Low Then
                 Dim strTempValue As String
-                If _PictureType = 1 Then
+                If _PictureType = PictureTypes.SASDate Then
                     strTempValue = UtilityMethods.SASDateToString(CInt(_RangeLimits.EndValue), False)
                 Else
                     strTempValue = UtilityMethods.SASDateTimeToString(_RangeLimits.EndValue, False)
@@ -483,7 +483,7 @@ Public Class RangeEditor
             Else
                 Dim strTempValue1 As String
                 Dim strTempValue2 As String
-                If _PictureType = 1 Then
+                If _PictureType = PictureTypes.SASDate Then
                     strTempValue1 = UtilityMethods.SASDateToString(CInt(_RangeLimits.StartValue), False)
                     strTempValue2 = UtilityMethods.SASDateToString(CInt(_RangeLimits.EndValue), False)
                 Else
@@ -501,9 +501,9 @@ Public Class RangeEditor
     End Sub
     Private Sub dateEndValue_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles dateEndValue.Validated
         Select Case _PictureType
-            Case 1  'date
+            Case PictureTypes.SASDate
                 _OutputRangeItem.EndValue = UtilityMethods.DotNetDateTimeToSASDate(dateEndValue.Value)
-            Case 3  'datetime
+            Case PictureTypes.SASDateTime
                 _OutputRangeItem.EndValue = UtilityMethods.DotNetDateAndTimeToSASDateTime(dateEndValue.Value, timeEndValue.Value)
             Case Else
                 Throw New Exception("Somehow we managed to get into the dateEndValue_Validated " & _
@@ -522,9 +522,9 @@ Public Class RangeEditor
     Private Sub timeEndValue_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles timeEndValue.Validating
         Dim tmpDouble As Double = Double.NaN
         Select Case _PictureType
-            Case 2  'time
+            Case PictureTypes.SASTime
                 tmpDouble = UtilityMethods.DotNetDateTimeToSASTime(timeEndValue.Value)
-            Case 3  'datetime
+            Case PictureTypes.SASDateTime
                 tmpDouble = UtilityMethods.DotNetDateAndTimeToSASDateTime(dateEndValue.Value, timeEndValue.Value)
             Case Else
                 Throw New Exception("Somehow we managed to get into the dateEndValue_Validating " & _
@@ -535,7 +535,7 @@ Public Class RangeEditor
             Dim strInvalidMsg As String
             If _RangeLimits.Low Then
                 Dim strTempValue As String
-                If _PictureType = 2 Then
+                If _PictureType = PictureTypes.SASTime Then
                     strTempValue = UtilityMethods.SASTimeToString(_RangeLimits.EndValue, False)
                 Else
                     strTempValue = UtilityMethods.SASDateTimeToString(_RangeLimits.EndValue, False)
@@ -544,7 +544,7 @@ Public Class RangeEditor
             Else
                 Dim strTempValue1 As String
                 Dim strTempValue2 As String
-                If _PictureType = 2 Then
+                If _PictureType = PictureTypes.SASTime Then
                     strTempValue1 = UtilityMethods.SASTimeToString(_RangeLimits.StartValue, False)
                     strTempValue2 = UtilityMethods.SASTimeToString(_RangeLimits.EndValue, False)
                 Else
@@ -562,9 +562,9 @@ Public Class RangeEditor
     End Sub
     Private Sub timeEndValue_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles timeEndValue.Validated
         Select Case _PictureType
-            Case 2  'time
+            Case PictureTypes.SASTime
                 _OutputRangeItem.EndValue = UtilityMethods.DotNetDateTimeToSASTime(timeEndValue.Value)
-            Case 3  'datetime
+            Case PictureTypes.SASDateTime
                 _OutputRangeItem.EndValue = UtilityMethods.DotNetDateAndTimeToSASDateTime(dateEndValue.Value, timeEndValue.Value)
             Case Else
                 Throw New Exception("Somehow we managed to get into the timeEndValue_Validated " & _
@@ -611,7 +611,7 @@ Public Class RangeEditor
     End Sub
     Private Sub chkUseMultiplier_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkUseMultiplier.CheckedChanged
         _OutputRangeItem.UseMultiplier = chkUseMultiplier.Checked
-        txtMultiplier.Enabled = ((_PictureType = 0) And chkUseMultiplier.Checked)
+        txtMultiplier.Enabled = ((_PictureType = PictureTypes.Numeric) And chkUseMultiplier.Checked)
     End Sub
     Private Sub txtMultiplier_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtMultiplier.Validating
         Dim tmpDouble As Double
@@ -680,13 +680,13 @@ Public Class RangeEditor
                 "Either modify the range or press the Cancel button to dismiss the dialog.", _
                 "Empty Range", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Select Case _PictureType
-                Case 0  'numeric
+                Case PictureTypes.Numeric
                     txtStartValue.Focus()
-                Case 1  'date
+                Case PictureTypes.SASDate
                     dateStartValue.Focus()
-                Case 2  'time
+                Case PictureTypes.SASTime
                     timeStartValue.Focus()
-                Case 3  'datetime
+                Case PictureTypes.SASDateTime
                     dateStartValue.Focus()
             End Select
             ' Leaving without setting DialogResult keeps the dialog open. btnAdd has no
@@ -742,7 +742,7 @@ Public Class RangeEditor
         txtStartValue.Text = _OutputRangeItem.StartValue.ToString(NumberFormatInfo.InvariantInfo)
         ' A date picture's value counts days; the others count seconds, which the datetime
         ' conversion takes. The time picker shows the time part of the same DateTime.
-        dateStartValue.Value = If(_PictureType = 1, UtilityMethods.SASDateToDotNetDateTime(CInt(_OutputRangeItem.StartValue)), UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.StartValue))
+        dateStartValue.Value = If(_PictureType = PictureTypes.SASDate, UtilityMethods.SASDateToDotNetDateTime(CInt(_OutputRangeItem.StartValue)), UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.StartValue))
         timeStartValue.Value = dateStartValue.Value
         chkIncludeStartValue.Checked = _OutputRangeItem.IncludeStartValue
 
@@ -752,7 +752,7 @@ Public Class RangeEditor
             optUseEndValue.Select()
         End If
         txtEndValue.Text = _OutputRangeItem.EndValue.ToString(NumberFormatInfo.InvariantInfo)
-        dateEndValue.Value = If(_PictureType = 1, UtilityMethods.SASDateToDotNetDateTime(CInt(_OutputRangeItem.EndValue)), UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.EndValue))
+        dateEndValue.Value = If(_PictureType = PictureTypes.SASDate, UtilityMethods.SASDateToDotNetDateTime(CInt(_OutputRangeItem.EndValue)), UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.EndValue))
         timeEndValue.Value = dateEndValue.Value
         chkIncludeEndValue.Checked = _OutputRangeItem.IncludeEndValue
 

@@ -9,7 +9,7 @@ Partial Public Class TestRanges
 #Region " Internal variables "
     Private _consumer As ISASTaskConsumer = Nothing
     Private _serverName As String = String.Empty
-    Private _pictureType As Integer = 0
+    Private _pictureType As Integer = PictureTypes.Numeric
     Private _defaultWidth As Integer = 12
     Private _formatCode As String = String.Empty
     Private tempFormatCreated As Boolean = False
@@ -33,17 +33,17 @@ Partial Public Class TestRanges
             End If
 
             _pictureType = Value
-            txtTestValue.Visible = (_pictureType = 0)
-            dateTestValue.Visible = ((_pictureType = 1) Or (_pictureType = 3))
-            timeTestValue.Visible = ((_pictureType = 2) Or (_pictureType = 3))
+            txtTestValue.Visible = (_pictureType = PictureTypes.Numeric)
+            dateTestValue.Visible = ((_pictureType = PictureTypes.SASDate) Or (_pictureType = PictureTypes.SASDateTime))
+            timeTestValue.Visible = ((_pictureType = PictureTypes.SASTime) Or (_pictureType = PictureTypes.SASDateTime))
 
-            If (_pictureType = 1) Or (_pictureType = 3) Then
+            If (_pictureType = PictureTypes.SASDate) Or (_pictureType = PictureTypes.SASDateTime) Then
                 ' The hidden text box's position is reused so the visible picker takes its place.
                 dateTestValue.Location = New Point(txtTestValue.Left, txtTestValue.Top)
             End If
-            If _pictureType = 2 Then
+            If _pictureType = PictureTypes.SASTime Then
                 timeTestValue.Location = New Point(txtTestValue.Left, txtTestValue.Top)
-            ElseIf _pictureType = 3 Then
+            ElseIf _pictureType = PictureTypes.SASDateTime Then
                 ' For type 3 the time picker sits 8 pixels to the right of the date picker.
                 timeTestValue.Location = New Point(dateTestValue.Left + dateTestValue.Width + 8, txtTestValue.Top)
             End If
@@ -85,15 +85,15 @@ Partial Public Class TestRanges
                 ' The display text depends on _pictureType, so PictureType must be set before
                 ' TestValues.
                 Select Case _pictureType
-                    Case 0
+                    Case PictureTypes.Numeric
                         currentListViewItem.SubItems(0).Text = Value(i).ToString
-                    Case 1
+                    Case PictureTypes.SASDate
                         ' CInt rounds to whole days, e.g. 100.6 is shown as day 101, while the Tag
                         ' keeps 100.6.
                         currentListViewItem.SubItems(0).Text = UtilityMethods.SASDateToString(CInt(Value(i)), False)
-                    Case 2
+                    Case PictureTypes.SASTime
                         currentListViewItem.SubItems(0).Text = UtilityMethods.SASTimeToString(Value(i), False)
-                    Case 3
+                    Case PictureTypes.SASDateTime
                         currentListViewItem.SubItems(0).Text = UtilityMethods.SASDateTimeToString(Value(i), False)
                 End Select
 
@@ -227,13 +227,13 @@ Partial Public Class TestRanges
         ' When the selection is cleared, the inputs reset to "0" and the current time.
         If lvwTestValues.SelectedIndices.Count <> 0 Then
             Select Case _pictureType
-                Case 0
+                Case PictureTypes.Numeric
                     txtTestValue.Text = CType(lvwTestValues.SelectedItems(0).Tag, Double).ToString(System.Globalization.NumberFormatInfo.InvariantInfo)
-                Case 1
+                Case PictureTypes.SASDate
                     dateTestValue.Value = UtilityMethods.SASDateToDotNetDateTime(CInt(CType(lvwTestValues.SelectedItems(0).Tag, Double)))
-                Case 2
+                Case PictureTypes.SASTime
                     timeTestValue.Value = UtilityMethods.SASTimeToDotNetDateTime(CType(lvwTestValues.SelectedItems(0).Tag, Double))
-                Case 3
+                Case PictureTypes.SASDateTime
                     dateTestValue.Value = UtilityMethods.SASDateTimeToDotNetDateTime(CType(lvwTestValues.SelectedItems(0).Tag, Double))
                     timeTestValue.Value = dateTestValue.Value
             End Select
@@ -263,20 +263,20 @@ Partial Public Class TestRanges
 
         Dim currentItem As New ListViewItem()
         Select Case _pictureType
-            Case 0
+            Case PictureTypes.Numeric
                 ' The Validating handler rejects such text before the click, so reaching this
                 ' point is treated as an error.
                 If Not Double.TryParse(txtTestValue.Text, System.Globalization.NumberStyles.AllowLeadingWhite Or System.Globalization.NumberStyles.AllowTrailingWhite Or System.Globalization.NumberStyles.AllowExponent Or System.Globalization.NumberStyles.AllowDecimalPoint Or System.Globalization.NumberStyles.AllowLeadingSign, System.Globalization.NumberFormatInfo.InvariantInfo, parsedNum) Then
                     Throw New Exception("The Test Value field contains an invalid number. We should not have reached this point if it did.")
                 End If
                 currentItem.SubItems(0).Text = parsedNum.ToString
-            Case 1
+            Case PictureTypes.SASDate
                 parsedNum = UtilityMethods.DotNetDateTimeToSASDate(dateTestValue.Value)
                 currentItem.SubItems(0).Text = UtilityMethods.SASDateToString(CInt(parsedNum), False)
-            Case 2
+            Case PictureTypes.SASTime
                 parsedNum = UtilityMethods.DotNetDateTimeToSASTime(timeTestValue.Value)
                 currentItem.SubItems(0).Text = UtilityMethods.SASTimeToString(parsedNum, False)
-            Case 3
+            Case PictureTypes.SASDateTime
                 ' The date part comes from the date picker and the time part from the time picker.
                 parsedNum = UtilityMethods.DotNetDateAndTimeToSASDateTime(dateTestValue.value, timeTestValue.Value)
                 currentItem.SubItems(0).Text = UtilityMethods.SASDateTimeToString(parsedNum, False)
@@ -296,18 +296,18 @@ Partial Public Class TestRanges
 
         ' Modify uses SelectedItems(0); the button is enabled only while a selection exists.
         Select Case _pictureType
-            Case 0
+            Case PictureTypes.Numeric
                 If Not Double.TryParse(txtTestValue.Text, System.Globalization.NumberStyles.AllowLeadingWhite Or System.Globalization.NumberStyles.AllowTrailingWhite Or System.Globalization.NumberStyles.AllowExponent Or System.Globalization.NumberStyles.AllowDecimalPoint Or System.Globalization.NumberStyles.AllowLeadingSign, System.Globalization.NumberFormatInfo.InvariantInfo, parsedNum) Then
                     Throw New Exception("The Test Value field contains an invalid number. We should not have reached this point if it did.")
                 End If
                 lvwTestValues.SelectedItems(0).SubItems(0).Text = parsedNum.ToString
-            Case 1
+            Case PictureTypes.SASDate
                 parsedNum = UtilityMethods.DotNetDateTimeToSASDate(dateTestValue.Value)
                 lvwTestValues.SelectedItems(0).SubItems(0).Text = UtilityMethods.SASDateToString(CInt(parsedNum), False)
-            Case 2
+            Case PictureTypes.SASTime
                 parsedNum = UtilityMethods.DotNetDateTimeToSASTime(timeTestValue.Value)
                 lvwTestValues.SelectedItems(0).SubItems(0).Text = UtilityMethods.SASTimeToString(parsedNum, False)
-            Case 3
+            Case PictureTypes.SASDateTime
                 parsedNum = UtilityMethods.DotNetDateAndTimeToSASDateTime(dateTestValue.value, timeTestValue.Value)
                 lvwTestValues.SelectedItems(0).SubItems(0).Text = UtilityMethods.SASDateTimeToString(parsedNum, False)
         End Select
