@@ -201,7 +201,7 @@ Public Class CompareForm
         End If
     End Sub
 
-    Private Sub btnVerboseOutput_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkVerboseOutput.CheckedChanged
+    Private Sub chkVerboseOutput_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkVerboseOutput.CheckedChanged
         ' A checked box means detailed output, so BriefSummary is stored as its inverse.
         _taskModel.BriefSummary = Not chkVerboseOutput.Checked
     End Sub

@@ -89,7 +89,7 @@ Public Class GeneralPanel
         Else
             ' Only the text shows the highest width of 40. _MaximumWidth keeps its last accepted
             ' value.
-            txtMaximumWidth.Text = 40.ToString
+            txtMaximumWidth.Text = MAXIMUM_WidthValue.ToString
         End If
 
         'Raise a ParametersUpdated event
@@ -249,7 +249,7 @@ Public Class GeneralPanel
             e.Cancel = True
             MessageBox.Show(Me, "The default width value is not valid." & vbCrLf & _
                 "It must be an integer value within the range " & 1.ToString & " to " & _
-                40.ToString & ".", "Default Width Error", _
+                MAXIMUM_WidthValue.ToString & ".", "Default Width Error", _
                 MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
@@ -258,11 +258,11 @@ Public Class GeneralPanel
         ' an Integer becomes 0. Both are then out of range.
         If Not Integer.TryParse(txtVal, Globalization.NumberStyles.Integer Or Globalization.NumberStyles.AllowTrailingSign, Globalization.CultureInfo.InvariantCulture, tmpDefaultWidth) Then tmpDefaultWidth = 0
 
-        If tmpDefaultWidth < 1 Or tmpDefaultWidth > 40 Then
+        If tmpDefaultWidth < 1 Or tmpDefaultWidth > MAXIMUM_WidthValue Then
             e.Cancel = True
             MessageBox.Show(Me, "The default width value is not valid." & vbCrLf & _
                 "It must be an integer value within the range " & 1.ToString & " to " & _
-                40.ToString & ".", "Default Width Error", _
+                MAXIMUM_WidthValue.ToString & ".", "Default Width Error", _
                 MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
@@ -316,18 +316,18 @@ Public Class GeneralPanel
             e.Cancel = True
             MessageBox.Show(Me, "The minimum width value is not valid." & vbCrLf & _
                 "It must be an integer value within the range " & 1.ToString & " to " & _
-                40.ToString & ".", "Minimum Width Error", _
+                MAXIMUM_WidthValue.ToString & ".", "Minimum Width Error", _
                 MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
 
         If Not Integer.TryParse(txtVal, Globalization.NumberStyles.Integer Or Globalization.NumberStyles.AllowTrailingSign, Globalization.CultureInfo.InvariantCulture, tmpMinimumWidth) Then tmpMinimumWidth = 0
 
-        If tmpMinimumWidth < 1 Or tmpMinimumWidth > 40 Then
+        If tmpMinimumWidth < 1 Or tmpMinimumWidth > MAXIMUM_WidthValue Then
             e.Cancel = True
             MessageBox.Show(Me, "The minimum width value is not valid." & vbCrLf & _
                 "It must be an integer value within the range " & 1.ToString & " to " & _
-                 40.ToString & ".", "Minimum Width Error", _
+                 MAXIMUM_WidthValue.ToString & ".", "Minimum Width Error", _
                 MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
@@ -377,18 +377,18 @@ Public Class GeneralPanel
             e.Cancel = True
             MessageBox.Show(Me, "The maximum width value is not valid." & vbCrLf & _
                 "It must be an integer value within the range " & 1.ToString & " to " & _
-                40.ToString & ".", "Maximum Width Error", _
+                MAXIMUM_WidthValue.ToString & ".", "Maximum Width Error", _
                 MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
 
         If Not Integer.TryParse(txtVal, Globalization.NumberStyles.Integer Or Globalization.NumberStyles.AllowTrailingSign, Globalization.CultureInfo.InvariantCulture, tmpMaximumWidth) Then tmpMaximumWidth = 0
 
-        If tmpMaximumWidth < 1 Or tmpMaximumWidth > 40 Then
+        If tmpMaximumWidth < 1 Or tmpMaximumWidth > MAXIMUM_WidthValue Then
             e.Cancel = True
             MessageBox.Show(Me, "The maximum width value is not valid." & vbCrLf & _
                 "It must be an integer value within the range " & 1.ToString & " to " & _
-                40.ToString & ".", "Maximum Width Error", _
+                MAXIMUM_WidthValue.ToString & ".", "Maximum Width Error", _
                 MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
