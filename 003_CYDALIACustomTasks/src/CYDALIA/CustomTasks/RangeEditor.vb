@@ -742,7 +742,7 @@ Public Class RangeEditor
         txtStartValue.Text = _OutputRangeItem.StartValue.ToString(NumberFormatInfo.InvariantInfo)
         ' A date picture's value counts days; the others count seconds, which the datetime
         ' conversion takes. The time picker shows the time part of the same DateTime.
-        dateStartValue.Value = If(_PictureType = PictureTypes.SASDate, UtilityMethods.SASDateToDotNetDateTime(CInt(_OutputRangeItem.StartValue)), UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.StartValue))
+        dateStartValue.Value = If(_PictureType = PictureTypes.SASDate, UtilityMethods.SASDateToDotNetDateTime(_OutputRangeItem.StartValue), UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.StartValue))
         timeStartValue.Value = dateStartValue.Value
         chkIncludeStartValue.Checked = _OutputRangeItem.IncludeStartValue
 
@@ -752,7 +752,7 @@ Public Class RangeEditor
             optUseEndValue.Select()
         End If
         txtEndValue.Text = _OutputRangeItem.EndValue.ToString(NumberFormatInfo.InvariantInfo)
-        dateEndValue.Value = If(_PictureType = PictureTypes.SASDate, UtilityMethods.SASDateToDotNetDateTime(CInt(_OutputRangeItem.EndValue)), UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.EndValue))
+        dateEndValue.Value = If(_PictureType = PictureTypes.SASDate, UtilityMethods.SASDateToDotNetDateTime(_OutputRangeItem.EndValue), UtilityMethods.SASDateTimeToDotNetDateTime(_OutputRangeItem.EndValue))
         timeEndValue.Value = dateEndValue.Value
         chkIncludeEndValue.Checked = _OutputRangeItem.IncludeEndValue
 

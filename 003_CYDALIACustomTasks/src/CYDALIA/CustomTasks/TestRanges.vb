@@ -230,7 +230,7 @@ Partial Public Class TestRanges
                 Case PictureTypes.Numeric
                     txtTestValue.Text = CType(lvwTestValues.SelectedItems(0).Tag, Double).ToString(System.Globalization.NumberFormatInfo.InvariantInfo)
                 Case PictureTypes.SASDate
-                    dateTestValue.Value = UtilityMethods.SASDateToDotNetDateTime(CInt(CType(lvwTestValues.SelectedItems(0).Tag, Double)))
+                    dateTestValue.Value = UtilityMethods.SASDateToDotNetDateTime(CType(lvwTestValues.SelectedItems(0).Tag, Double))
                 Case PictureTypes.SASTime
                     timeTestValue.Value = UtilityMethods.SASTimeToDotNetDateTime(CType(lvwTestValues.SelectedItems(0).Tag, Double))
                 Case PictureTypes.SASDateTime
